@@ -82,7 +82,6 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
 	// END-SNIPPET
 
 	// BEGIN-SNIPPET: CS_FILE_EXPLORER_LIST
-	delegate void PathChangedDelegate(string path);
 
 	sealed class FileListView : BetterListView
 	{
