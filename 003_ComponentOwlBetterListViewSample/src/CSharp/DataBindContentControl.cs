@@ -67,7 +67,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
       // The owner must handle GetDataSourceType. Every handler here invokes it without a null
       // check.
       DataSourceType dataSource = this.GetDataSourceType();
-      if (dataSource == DataSourceType.Fixed) {
+      if (dataSource == DataSourceType.ArrayString) {
         string[] array = (string[]) this.listView.DataSource;
         string[] tempArray = new string[array.Length];
         array.CopyTo(tempArray, 0);
@@ -179,7 +179,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
       }
 
       DataSourceType dataSource = this.GetDataSourceType();
-      if (dataSource == DataSourceType.Fixed) {
+      if (dataSource == DataSourceType.ArrayString) {
         string[] array = (string[]) this.listView.DataSource;
         string[] tempArray = new string[array.Length];
         array.CopyTo(tempArray, 0);
@@ -252,7 +252,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
     private IBetterListViewEmbeddedControl BetterListViewOnRequestEmbeddedControl(object sender, BetterListViewRequestEmbeddedControlEventArgs eventArgs) {
       IBetterListViewEmbeddedControl control;
       switch (this.GetDataSourceType()) {
-        case DataSourceType.Fixed: {
+        case DataSourceType.ArrayString: {
             if (eventArgs.SubItem.Index == 0) {
               control = new BetterListViewTextBoxEmbeddedControl();
             }
@@ -309,7 +309,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
 
     private void ButtonAddListViewOnClick(object sender, EventArgs e) {
       DataSourceType dataSource = this.GetDataSourceType();
-      if (dataSource == DataSourceType.Fixed) {
+      if (dataSource == DataSourceType.ArrayString) {
         MessageBox.Show(
           "Cannot add new items in a fixed-size array.",
           "Add Row",
@@ -346,7 +346,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
     }
 
     private void ButtonRemoveListViewOnClick(object sender, EventArgs eventArgs) {
-      if (this.GetDataSourceType() == DataSourceType.Fixed) {
+      if (this.GetDataSourceType() == DataSourceType.ArrayString) {
         MessageBox.Show(
           "Cannot remove items from a fixed-size array.",
           "Remove Row",

@@ -26,7 +26,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
             var contentControl = new EmbeddedControlSampleContentControl();
 
             // This sample has no options panel, so null fills the options slot.
-            SetControls(contentControl.ListView, contentControl, null);
+            SetControls(contentControl.ListViewControl, contentControl, null);
         }
     }
 }

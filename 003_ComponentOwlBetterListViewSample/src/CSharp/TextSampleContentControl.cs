@@ -123,9 +123,9 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
             });
             // Both wrapping rows allow at most four lines; only the wrapping mode differs.
             itemsWrapping[0].SubItems[1].MaximumTextLines = 4;
-            itemsWrapping[0].SubItems[1].TextWrapping = BetterListViewTextWrapping.Layout;
+            itemsWrapping[0].SubItems[1].TextWrapping = BetterListViewTextWrapping.None;
             itemsWrapping[1].SubItems[1].MaximumTextLines = 4;
-            itemsWrapping[1].SubItems[1].TextWrapping = BetterListViewTextWrapping.None;
+            itemsWrapping[1].SubItems[1].TextWrapping = BetterListViewTextWrapping.Layout;
             itemsWrapping[0].ToolTips.Add(new BetterListViewToolTipInfo( BetterListViewToolTipLocation.Center, 
                 (ItemToolTipText + "Text wraping is turned off." + System.Environment.NewLine +
                 "Each line is trimmed separately, but never wrapped." + System.Environment.NewLine +

@@ -18,9 +18,9 @@ Namespace ComponentOwl.BetterListView.Samples.VB
                 New BetterListViewItem("default height") With {.AlignHorizontal = TextAlignmentHorizontal.Center})
 
             ' This adds ten items, from 20 to 65 pixels in 5-pixel steps.
-            For height = 20 To 65 Step 5
+            For itemHeight As Integer = 20 To 65 Step 5
                 listView.Items.Add( _
-                    New BetterListViewItem() With {.AlignHorizontal = TextAlignmentHorizontal.Center, .CustomHeight = height, .Text = String.Format("{0}  pixels", height)})
+                    New BetterListViewItem() With {.AlignHorizontal = TextAlignmentHorizontal.Center, .CustomHeight = itemHeight, .Text = String.Format("{0}  pixels", itemHeight)})
             Next
 
             ' Selecting every item highlights each row's full custom height.

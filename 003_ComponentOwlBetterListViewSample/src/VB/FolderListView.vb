@@ -108,9 +108,9 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 		''' </summary>
 		Private ReadOnly Property DefaultDrivePath() As String
 			Get
-				' This is the first character of the assembly location plus ":\". For example,
-				' "C:\Samples\App.exe" gives "C:\", which is compared with the root item texts.
-				Return Assembly.GetAssembly(Me.GetType).Location.Substring(0, 1) & ":\"
+				' This is the root of the assembly location. For example, "C:\Samples\App.exe" gives
+				' "C:\" (and "/opt/App.exe" gives "/"), which is compared with the root item texts.
+				Return Path.GetPathRoot(Assembly.GetAssembly(Me.GetType).Location)
 			End Get
 		End Property
 		

@@ -32,8 +32,7 @@ namespace ComponentOwl.EmailSubmit
                 sFirstName = (string)args[1];
             if (args.Length > 2)
                 sProductCode = (string)args[2];
-            SendEmailAdddressToComponentOwl(sEmail, sFirstName, sProductCode);
-            return 0;
+            return SendEmailAdddressToComponentOwl(sEmail, sFirstName, sProductCode) ? 0 : 1;
         }
 
         public static bool SendEmailAdddressToComponentOwl(string sEmail, string sFirstName, string sProductCode)
