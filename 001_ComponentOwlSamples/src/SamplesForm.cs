@@ -29,7 +29,7 @@ namespace ComponentOwl.Samples {
             labelHint = new Label { Dock = DockStyle.Top, Height = 40, Padding = new Padding(8), Font = WinFormsUtils.CreateFont(FontStyle.Bold) };
             panelContent = new Panel { Dock = DockStyle.Fill, Padding = new Padding(8) };
             panelOptions = new Panel { Dock = DockStyle.Right, Padding = new Padding(8), Visible = false };
-            LinkLabel linkLabel = new LinkLabel { Dock = DockStyle.Bottom, Height = 28, Padding = new Padding(8, 4, 8, 4), Text = attribute.LinkCaption };
+            LinkLabel linkLabel = new LinkLabel { Dock = DockStyle.Bottom, Height = 28, Text = attribute.LinkCaption };
             linkLabel.LinkClicked += (sender, e) => Process.Start(attribute.Url);
 
             Controls.Add(panelContent);

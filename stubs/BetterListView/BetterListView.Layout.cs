@@ -70,7 +70,7 @@ namespace ComponentOwl.BetterListView {
             }
         }
 
-        /// <summary>False: every repaint redraws the whole inner client area.</summary>
+        /// <summary>False: InvalidationInfo.Region is always empty, i.e. every repaint covers the whole inner client area.</summary>
         public bool OptimizedInvalidation {
             get { return this.optimizedInvalidation; }
             set {

@@ -146,12 +146,12 @@ namespace ComponentOwl.BetterListView {
         protected override void OnPaint(PaintEventArgs e) {
             EnsureLayout();
             Rectangle clip = e.ClipRectangle;
+            // The control always invalidates itself whole; a partial repaint (an exposed area) is
+            // reported only with optimized invalidation, else the region is empty (everything).
             bool partial = !clip.Contains(ClientRectangle);
             this.invalidationInfo.Region = this.optimizedInvalidation && partial ? Rectangle.Intersect(clip, this.innerRectangle) : Rectangle.Empty;
             DrawingRedrawCore(e.Graphics);
             base.OnPaint(e);
-            // Without optimized invalidation a partial repaint is followed by a whole one.
-            if (!this.optimizedInvalidation && partial) Invalidate();
         }
 
         /// <summary>Paints the whole control: background, groups and items, column headers, border.</summary>
@@ -164,13 +164,16 @@ namespace ComponentOwl.BetterListView {
             GraphicsState state = graphics.Save();
             graphics.SetClip(this.itemsRectangle, CombineMode.Intersect);
             if (!ColorSortedColumn.IsEmpty && View == BetterListViewView.Details) {
-                // Sorted columns are tinted under the items.
+                // The cells of sorted columns are tinted under the items.
                 using (SolidBrush brush = new SolidBrush(ColorSortedColumn)) {
                     foreach (BetterListViewSortInfo sortInfo in SortList) {
                         if (sortInfo.ColumnIndex < 0 || sortInfo.ColumnIndex >= Columns.Count) continue;
                         BetterListViewColumnHeaderBounds bounds;
                         if (!this.columnBounds.TryGetValue(Columns[sortInfo.ColumnIndex], out bounds)) continue;
-                        graphics.FillRectangle(brush, bounds.BoundsOuter.Left, this.itemsRectangle.Top, bounds.BoundsOuter.Width, this.itemsRectangle.Height);
+                        foreach (BetterListViewItemBounds row in this.itemBounds.Values) {
+                            Rectangle cell = Rectangle.Intersect(row.BoundsOuter, new Rectangle(bounds.BoundsOuter.Left, row.BoundsOuter.Top, bounds.BoundsOuter.Width, row.BoundsOuter.Height));
+                            if (cell.IntersectsWith(this.itemsRectangle)) graphics.FillRectangle(brush, cell);
+                        }
                     }
                 }
             }
