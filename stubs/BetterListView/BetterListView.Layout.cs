@@ -294,8 +294,8 @@ namespace ComponentOwl.BetterListView {
             this.innerRectangle = inner;
             BetterListViewView view = View;
 
-            // Column headers (Details view only).
-            this.headerVisible = view == BetterListViewView.Details && (Columns.Count > 0 || ColumnsDisplayMode == BetterListViewColumnHeaderDisplayMode.ShowDetails);
+            // Column headers (see BetterListViewColumnHeaderDisplayMode).
+            this.headerVisible = ColumnsDisplayMode == BetterListViewColumnHeaderDisplayMode.ShowDetails ? view == BetterListViewView.Details : Columns.Count > 0;
             this.headerHeight = 0;
             if (this.headerVisible) {
                 int lines = Math.Max(1, LayoutColumns.MaximumTextLines);
@@ -734,7 +734,8 @@ namespace ComponentOwl.BetterListView {
                 for (int index = 0; index < cells && index < item.SubItems.Count; index++) {
                     BetterListViewSubItem subItem = item.SubItems[index];
                     int maximumLines = Math.Max(1, subItem.MaximumTextLines);
-                    int lines = 1;
+                    // Without auto-sizing every Details row holds the layout's number of lines.
+                    int lines = autoSize ? 1 : Math.Max(1, Layout.MaximumTextLines);
                     if (autoSize && maximumLines > 1) {
                         int width = (Columns.Count > 0 ? Columns[index].Width : rowWidth) - Layout.ElementInnerPadding.Horizontal - Layout.TextPadding.Horizontal;
                         if (index == 0) {

@@ -277,10 +277,7 @@ namespace ComponentOwl.BetterListView {
                     : new[] { new Point(middle - 4, top), new Point(middle + 4, top), new Point(middle, top + 4) };
                 graphics.FillPolygon(SystemBrushes.ControlDark, glyph);
             }
-            using (StringFormat format = CreateStringFormat(column.AlignHorizontal, column.AlignVertical, column.TextTrimming, Math.Max(1, LayoutColumns.MaximumTextLines), false))
-            using (SolidBrush brush = new SolidBrush(ForeColor)) {
-                graphics.DrawString(FirstLines(column.Text, LayoutColumns.MaximumTextLines), column.Font, brush, bounds.BoundsText, format);
-            }
+            DrawText(graphics, column.Text, column.Font, ForeColor, bounds.BoundsText, column.AlignHorizontal, column.AlignVertical, column.TextTrimming, LayoutColumns.MaximumTextLines, true, false);
         }
 
         /// <summary>Draws the default group header: expand button, image, text and separator.</summary>
@@ -288,6 +285,11 @@ namespace ComponentOwl.BetterListView {
             Graphics graphics = eventArgs.Graphics;
             BetterListViewGroup group = eventArgs.Group;
             BetterListViewGroupBounds bounds = eventArgs.GroupBounds;
+            // With DisplayHighlight the header under the mouse is highlighted; a focused header has a focus rectangle.
+            if ((GroupHeaderBehavior & BetterListViewGroupHeaderBehavior.DisplayHighlight) != 0 && bounds.BoundsOuter.Contains(PointToClient(Control.MousePosition))) {
+                using (SolidBrush brush = new SolidBrush(Color.FromArgb(40, SystemColors.Highlight))) graphics.FillRectangle(brush, bounds.BoundsSelection);
+            }
+            if (Focused && ReferenceEquals(FocusedGroup, group)) ControlPaint.DrawFocusRectangle(graphics, bounds.BoundsSelection);
             if (eventArgs.DrawExpandButton && !bounds.BoundsExpandButton.IsEmpty) DrawExpandButton(graphics, bounds.BoundsExpandButton, group.IsExpanded);
             if (group.Image != null && !bounds.BoundsImage.IsEmpty) graphics.DrawImage(group.Image, bounds.BoundsImage);
             using (StringFormat format = CreateStringFormat(TextAlignmentHorizontal.Left, TextAlignmentVertical.Middle, TextTrimming.EllipsisCharacter, 1, false))
@@ -336,14 +338,10 @@ namespace ComponentOwl.BetterListView {
                 if (!eventArgs.DrawText || subItemBounds.BoundsText.Width <= 0 || subItemBounds.BoundsText.Height <= 0) continue;
                 // Text of a tile after the first line is the sub-item's, in a paler colour.
                 Color foreColor = tiles && index > 0 ? SystemColors.GrayText : subItem.ForeColor;
-                int lines = tiles || (View == BetterListViewView.Details && !AutoSizeItemsInDetailsView) ? 1 : Math.Max(1, subItem.MaximumTextLines);
                 bool centered = View == BetterListViewView.LargeIcon || View == BetterListViewView.Thumbnails;
                 TextAlignmentHorizontal alignHorizontal = centered ? TextAlignmentHorizontal.Center : subItem.AlignHorizontal;
                 TextAlignmentVertical alignVertical = centered ? TextAlignmentVertical.Top : subItem.AlignVertical;
-                using (StringFormat format = CreateStringFormat(alignHorizontal, alignVertical, subItem.TextTrimming, lines, subItem.HotkeyPrefix))
-                using (SolidBrush brush = new SolidBrush(foreColor)) {
-                    graphics.DrawString(FirstLines(subItem.DisplayText, lines), subItem.Font, brush, subItemBounds.BoundsText, format);
-                }
+                DrawText(graphics, subItem.DisplayText, subItem.Font, foreColor, subItemBounds.BoundsText, alignHorizontal, alignVertical, subItem.TextTrimming, tiles ? 1 : subItem.MaximumTextLines, subItem.TextWrapping != BetterListViewTextWrapping.None, subItem.HotkeyPrefix);
             }
             if (DrawItem != null) DrawItem(this, eventArgs);
         }
@@ -478,6 +476,33 @@ namespace ComponentOwl.BetterListView {
             }
             else if (checkState == CheckState.Indeterminate) {
                 using (SolidBrush brush = new SolidBrush(markColor)) graphics.FillRectangle(brush, Rectangle.Inflate(box, -3, -3));
+            }
+        }
+
+        // Draws up to the given number of lines of text (as many as the bounds hold), aligned in the
+        // bounds. Wrapped text goes in one box whose last line is trimmed; text that does not wrap is
+        // drawn line by line, each line trimmed on its own (or clipped, without trimming).
+        private static void DrawText(Graphics graphics, string text, Font font, Color color, Rectangle bounds, TextAlignmentHorizontal alignHorizontal, TextAlignmentVertical alignVertical, TextTrimming trimming, int maximumLines, bool wrap, bool hotkeyPrefix) {
+            if (string.IsNullOrEmpty(text) || bounds.Width <= 0) return;
+            int lineHeight = MeasureLineHeight(font);
+            int lines = Math.Max(1, Math.Min(maximumLines, bounds.Height / lineHeight));
+            wrap = wrap && lines > 1;
+            string shownText = FirstLines(text, lines);
+            string[] shown = shownText.Split('\n');
+            int height = (wrap ? lines : shown.Length) * lineHeight;
+            int spare = bounds.Height - height;
+            int top = bounds.Top + (alignVertical == TextAlignmentVertical.Top ? 0 : alignVertical == TextAlignmentVertical.Bottom ? spare : spare / 2);
+            using (StringFormat format = CreateStringFormat(alignHorizontal, alignVertical, trimming, 0, hotkeyPrefix))
+            using (SolidBrush brush = new SolidBrush(color)) {
+                format.FormatFlags |= trimming == TextTrimming.None && !wrap ? StringFormatFlags.NoWrap : StringFormatFlags.LineLimit;
+                if (wrap) {
+                    graphics.DrawString(shownText, font, brush, new Rectangle(bounds.Left, top, bounds.Width, height), format);
+                    return;
+                }
+                format.LineAlignment = StringAlignment.Center;
+                for (int line = 0; line < shown.Length; line++) {
+                    graphics.DrawString(shown[line].TrimEnd('\r'), font, brush, new Rectangle(bounds.Left, top + line * lineHeight, bounds.Width, lineHeight), format);
+                }
             }
         }
 

@@ -98,7 +98,7 @@ namespace ComponentOwl.BetterListView {
         Nominal = 0x20
     }
 
-    // Auto: headers shown in Details view when there are columns; ShowDetails: always in Details view.
+    // Auto: headers shown in every view when there are columns; ShowDetails: in Details view only, always.
     public enum BetterListViewColumnHeaderDisplayMode {
         Auto = 0,
         Automatic = Auto,

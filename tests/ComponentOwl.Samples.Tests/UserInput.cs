@@ -20,6 +20,9 @@ namespace ComponentOwl.Samples.Tests {
         }
 
         public static void DoubleClick(Control control, Point location) {
+            // The pointer is where the user double-clicks: handlers read it from Control.MousePosition.
+            if (control.IsHandleCreated)
+                Cursor.Position = control.PointToScreen(location);
             Click(control, location);
             var args = new MouseEventArgs(MouseButtons.Left, 2, location.X, location.Y, 0);
             Raise(control, "OnMouseDown", args);

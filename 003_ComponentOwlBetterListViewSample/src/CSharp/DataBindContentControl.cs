@@ -136,9 +136,13 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
         return;
       }
 
-      // Assumes the sub-item index equals the table column index. When the label cannot be
-      // converted to the column type, ConvertFromString throws and the edit is cancelled.
-      Type dataType = ((DataView) this.listView.DataSource).Table.Columns[eventArgs.SubItem.Index].DataType;
+      // The edited cell shows the member its column displays (without columns, the list's
+      // DisplayMember). When the label cannot be converted to that member's type,
+      // ConvertFromString throws and the edit is cancelled.
+      string member = this.listView.Columns.Count != 0 ?
+        this.listView.Columns[eventArgs.SubItem.Index].DisplayMember :
+        this.listView.DisplayMember;
+      Type dataType = ((DataView) this.listView.DataSource).Table.Columns[member].DataType;
       TypeConverter converter = TypeDescriptor.GetConverter(dataType);
 
       try {

@@ -607,7 +607,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
           // Deletion is offered only after a successful load. Answering No keeps the file.
           DialogResult dialogDeleteResult = MessageBox.Show(
             string.Format(System.Globalization.CultureInfo.CurrentCulture, "Content has been successfully loaded from:{0}'{1}'.{0}{0}Delete the source file?", Environment.NewLine, filename),
-            CaptionSave, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
+            CaptionLoad, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
           if (dialogDeleteResult == DialogResult.Yes)
           {
             // Any of these delete failures shows the same message. The list already loaded is kept
@@ -618,19 +618,19 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
             }
             catch (DirectoryNotFoundException)
             {
-              ShowDeleteError(CaptionSave);
+              ShowDeleteError(CaptionLoad);
             }
             catch (IOException)
             {
-              ShowDeleteError(CaptionSave);
+              ShowDeleteError(CaptionLoad);
             }
             catch (NotSupportedException)
             {
-              ShowDeleteError(CaptionSave);
+              ShowDeleteError(CaptionLoad);
             }
             catch (UnauthorizedAccessException)
             {
-              ShowDeleteError(CaptionSave);
+              ShowDeleteError(CaptionLoad);
             }
           }
         }

@@ -559,10 +559,14 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 			
 			' Splitting on the volume separator turns "C:\Windows\System32" into "C", "Windows",
 			' "System32". The first token is matched only against the first character of each root
-			' item's text.
+			' item's text. Where the root has no letter ("/usr/lib"), the root itself is the first
+			' token, so it matches the "/" root item.
 			If Not success Then
 				Dim partitions As String() = path.Split(System.IO.Path.PathSeparator, System.IO.Path.VolumeSeparatorChar, System.IO.Path.DirectorySeparatorChar, System.IO.Path.AltDirectorySeparatorChar)
 				Dim partitionList As New List(Of String)()
+				If path.StartsWith(System.IO.Path.DirectorySeparatorChar) AndAlso System.IO.Path.VolumeSeparatorChar = System.IO.Path.DirectorySeparatorChar Then
+					partitionList.Add(System.IO.Path.DirectorySeparatorChar.ToString())
+				End If
 				Dim partition As String
 				For Each partition In partitions
 					If partition.Length <> 0 Then

@@ -4,7 +4,8 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 
   ''' <summary>
   '''  A folder in FolderListView: a drive, a special folder or a plain folder. Items order by
-  '''  name, as AddDirectories adds them.
+  '''  name, as AddDirectories adds them. A folder starts collapsed: FolderListView loads the
+  '''  folders below its children when it is expanded (OnItemExpand).
   ''' </summary>
   Friend NotInheritable Class FolderListViewItem
     Inherits BetterListViewItem
@@ -25,6 +26,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
       Me.m_isSpecialNode = True
       Me.m_specialFolder = specialFolder
       Me.ImageIndex = CType(icon, Integer)
+      Me.IsExpanded = False
     End Sub
 
     ''' <summary>
@@ -35,6 +37,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
       Me.m_icon = icon
       Me.m_iconExpanded = iconExpanded
       Me.ImageIndex = CType(icon, Integer)
+      Me.IsExpanded = False
     End Sub
 
     ''' <summary>
