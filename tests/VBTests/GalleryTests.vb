@@ -1,6 +1,4 @@
 Imports System.Collections.Generic
-Imports System.Runtime.ExceptionServices
-Imports System.Threading
 Imports ComponentOwl.Samples
 Imports Xunit
 
@@ -74,26 +72,6 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
       Next
       Return result
     End Function
-
-    ''' <summary>
-    '''  Windows Forms wants a single-threaded apartment; the test runner's threads are not.
-    ''' </summary>
-    Private Shared Sub RunOnStaThread(ByVal body As ThreadStart)
-      Dim failure As Exception = Nothing
-      Dim thread As New Thread(Sub()
-                                 Try
-                                   body()
-                                 Catch ex As Exception
-                                   failure = ex
-                                 End Try
-                               End Sub)
-      thread.SetApartmentState(ApartmentState.STA)
-      thread.Start()
-      thread.Join()
-      If failure IsNot Nothing Then
-        ExceptionDispatchInfo.Capture(failure).Throw()
-      End If
-    End Sub
 
   End Class
 
