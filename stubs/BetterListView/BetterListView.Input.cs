@@ -30,8 +30,11 @@ namespace ComponentOwl.BetterListView {
         #region Mouse
 
         protected override void OnMouseDown(MouseEventArgs e) {
+            LabelEditMouseDown(e);     // label editing (BetterListView.Editing.cs), before focus and selection change
             if (!Focused && CanFocus) Focus();
             BetterListViewHitTestInfo hit = HitTest(e.Location);
+            SortMouseDown(hit, e);     // a column header click sorts on mouse up (BetterListView.cs, Sorting)
+            DragMouseDown(e, hit);     // item and column header drags (BetterListView.DragDrop.cs)
             this.mouseDownHit = hit;
             this.mouseDownButton = e.Button;
             this.pendingSelectItem = null;
@@ -47,10 +50,16 @@ namespace ComponentOwl.BetterListView {
         }
 
         protected override void OnMouseUp(MouseEventArgs e) {
+            bool dragged = DragMouseUp(e);     // ends a drag (BetterListView.DragDrop.cs); its release is no click
+            if (dragged) this.pendingSelectItem = null;
             BetterListViewItem item = this.pendingSelectItem;
             this.pendingSelectItem = null;
             if (item != null && ReferenceEquals(GetItemAt(e.Location), item)) {
                 SetSelection(new[] { item }, BetterListViewSelectionChangeMode.MouseUp);
+            }
+            if (!dragged) {
+                SortMouseUp(e);
+                LabelEditMouseUp(e);
             }
             base.OnMouseUp(e);
         }
@@ -64,6 +73,7 @@ namespace ComponentOwl.BetterListView {
 
         protected override void OnDoubleClick(EventArgs e) {
             base.OnDoubleClick(e);
+            LabelEditDoubleClick();
             if (Activation == ItemActivation.OneClick || this.mouseDownButton != MouseButtons.Left) return;
             BetterListViewItem item = ActivationItem();
             if (item != null) RaiseItemActivate(new BetterListViewItemActivateEventArgs(item));
@@ -71,6 +81,7 @@ namespace ComponentOwl.BetterListView {
 
         protected override void OnMouseMove(MouseEventArgs e) {
             base.OnMouseMove(e);
+            if (DragMouseMove(e)) return;      // a drag (BetterListView.DragDrop.cs): no hot tracking
             BetterListViewHitTestInfo hit = HitTest(e.Location);
             SetHotElement(hit.ItemDisplay ?? (object)((hit.Locations & BetterListViewHitTestLocations.Group) != 0 ? hit.Group : null));
         }
@@ -81,6 +92,7 @@ namespace ComponentOwl.BetterListView {
         }
 
         private void MouseDownLeft(BetterListViewHitTestInfo hit, Keys modifiers) {
+            if (hit.ColumnHeaderHit != null) return;   // headers: sorting (on mouse up)
             if ((hit.Locations & BetterListViewHitTestLocations.GroupExpandButton) != 0) {
                 hit.Group.IsExpanded = !hit.Group.IsExpanded;
                 return;
@@ -184,6 +196,10 @@ namespace ComponentOwl.BetterListView {
         protected override void OnKeyDown(KeyEventArgs e) {
             base.OnKeyDown(e);
             if (e.Handled) return;
+            if (LabelEditKeyDown(e)) {     // F2 (BetterListView.Editing.cs)
+                e.Handled = true;
+                return;
+            }
             switch (e.KeyCode) {
                 case Keys.Up:
                 case Keys.Down:
@@ -418,28 +434,18 @@ namespace ComponentOwl.BetterListView {
         }
 
         // The user's click or Space on an item's check box: the next state that CheckBoxes allows
-        // (a radio button only checks); in TreeView mode the children follow and the parents show
-        // whether all, none or some of their children are checked.
+        // (a radio button only checks). ThreeState and TreeView (three-state boxes in the item
+        // tree) cycle through Indeterminate; how parents and children follow each other is left to
+        // the CheckedItemsChanged handlers (see the Overview sample).
         private void ToggleCheckState(BetterListViewItem item) {
             if (ReadOnly || !HasCheckBox(item)) return;
             CheckState state = item.CheckState;
             CheckState next;
             if (item.CheckBoxAppearance == BetterListViewCheckBoxAppearance.RadioButton) next = CheckState.Checked;
-            else if (CheckBoxes == BetterListViewCheckBoxes.ThreeState) next = state == CheckState.Unchecked ? CheckState.Checked : state == CheckState.Checked ? CheckState.Indeterminate : CheckState.Unchecked;
+            else if (CheckBoxes == BetterListViewCheckBoxes.ThreeState || CheckBoxes == BetterListViewCheckBoxes.TreeView) next = state == CheckState.Unchecked ? CheckState.Checked : state == CheckState.Checked ? CheckState.Indeterminate : CheckState.Unchecked;
             else next = state == CheckState.Checked ? CheckState.Unchecked : CheckState.Checked;
             if (next == state) return;
-            if (CheckBoxes != BetterListViewCheckBoxes.TreeView) {
-                ChangeCheckState(new[] { item }, next);
-                return;
-            }
-            List<BetterListViewItem> subtree = new List<BetterListViewItem> { item };
-            subtree.AddRange(EnumerateDeep(item.ChildItems));
-            ChangeCheckState(subtree, next);
-            for (BetterListViewItem parent = item.ParentItem; parent != null; parent = parent.ParentItem) {
-                CheckState combined = parent.ChildItems.All(child => child.CheckState == CheckState.Checked) ? CheckState.Checked
-                    : parent.ChildItems.All(child => child.CheckState == CheckState.Unchecked) ? CheckState.Unchecked : CheckState.Indeterminate;
-                ChangeCheckState(new[] { parent }, combined);
-            }
+            ChangeCheckState(new[] { item }, next);
         }
 
         // The user's click on a sub-item check box (a radio button only checks).

@@ -298,9 +298,9 @@ namespace ComponentOwl.BetterListView {
             this.headerVisible = ColumnsDisplayMode == BetterListViewColumnHeaderDisplayMode.ShowDetails ? view == BetterListViewView.Details : Columns.Count > 0;
             this.headerHeight = 0;
             if (this.headerVisible) {
-                int lines = Math.Max(1, LayoutColumns.MaximumTextLines);
                 int textHeight = 0;
                 foreach (BetterListViewColumnHeader column in Columns) {
+                    int lines = ColumnTextLines(column);
                     int width = column.Width - 2 * HeaderPadding - (column.Image != null ? column.Image.Width + Gap : 0);
                     textHeight = Math.Max(textHeight, Math.Min(TextLines(column.Text, column.Font, lines > 1 ? width : 0), lines) * MeasureLineHeight(column.Font));
                 }
@@ -385,6 +385,12 @@ namespace ComponentOwl.BetterListView {
             this.contentHeight = y - this.itemsRectangle.Top;
         }
 
+        // Lines a column header may take: a MultiLine header as many as its text needs, others
+        // LayoutColumns.MaximumTextLines.
+        internal int ColumnTextLines(BetterListViewColumnHeader column) {
+            return (column.Style & BetterListViewColumnHeaderStyle.MultiLine) != 0 ? int.MaxValue : Math.Max(1, LayoutColumns.MaximumTextLines);
+        }
+
         private int LayoutGroup(BetterListViewGroup group, int top) {
             BetterListViewLayoutGroups layout = LayoutGroupsCurrent;
             Font font = group.Font;
@@ -392,7 +398,10 @@ namespace ComponentOwl.BetterListView {
             Padding innerPadding = layout.ElementInnerPadding;
             Padding imagePadding = layout.ImagePadding;
             Padding textPadding = layout.TextPadding;
-            int contentHeight = font.Height + textPadding.Vertical;
+            // The header shows each of its lines.
+            int lines = LineCount(group.Header);
+            int textHeight = lines == 1 ? font.Height : lines * MeasureLineHeight(font);
+            int contentHeight = textHeight + textPadding.Vertical;
             if (image != null) contentHeight = Math.Max(contentHeight, image.Height + imagePadding.Vertical);
             if (ShowGroupExpandButtons) contentHeight = Math.Max(contentHeight, ExpandButtonSlot);
             int height = Math.Max(contentHeight + innerPadding.Vertical, layout.MinimumSize.Height);
@@ -417,7 +426,7 @@ namespace ComponentOwl.BetterListView {
             int textLeft = x + textPadding.Left;
             if (group.HeaderAlignmentHorizontal == TextAlignmentHorizontal.Center) textLeft += (available - textWidth) / 2;
             else if (group.HeaderAlignmentHorizontal == TextAlignmentHorizontal.Right) textLeft += available - textWidth;
-            bounds.BoundsText = new Rectangle(textLeft, middle - font.Height / 2, textWidth, font.Height);
+            bounds.BoundsText = new Rectangle(textLeft, middle - textHeight / 2, textWidth, textHeight);
             this.layoutGroups.Add(group);
             this.groupBounds[group] = bounds;
             return top + height;
@@ -463,22 +472,31 @@ namespace ComponentOwl.BetterListView {
                     imageSlot = subItem != null && subItem.Image != null ? FitSize(subItem.Image.Size, new Size(subItem.Image.Width, Math.Max(1, inner.Height))) : Size.Empty;
                 }
                 subItemBounds.BoundsInner = new Rectangle(x, inner.Top, Math.Max(0, cellRight - x), inner.Height);
+                int textBottom = inner.Bottom;
                 if (imageSlot.Width > 0) {
                     Image image = subItem != null ? subItem.Image : null;
                     Size imageSize = image != null ? FitSize(image.Size, imageSlot) : Size.Empty;
-                    // Right-aligned images sit at the end of the cell, the text before them.
+                    // Right-aligned images sit at the end of the cell, the text before them; an
+                    // image aligned below the text sits at the bottom of the cell, under it.
                     bool right = subItem != null && subItem.AlignHorizontalImage == BetterListViewImageAlignmentHorizontal.Right;
                     int slotLeft = right ? cellRight - context.ImagePadding.Right - imageSlot.Width : x + context.ImagePadding.Left;
-                    subItemBounds.BoundsImage = new Rectangle(slotLeft + (imageSlot.Width - imageSize.Width) / 2, middle - imageSize.Height / 2, imageSize.Width, imageSize.Height);
-                    if (right) cellRight = slotLeft - context.ImagePadding.Left;
-                    else x += imageSlot.Width + context.ImagePadding.Horizontal;
+                    if (ImageBelow(subItem)) {
+                        subItemBounds.BoundsImage = new Rectangle(slotLeft + (imageSlot.Width - imageSize.Width) / 2, inner.Bottom - context.ImagePadding.Bottom - imageSize.Height, imageSize.Width, imageSize.Height);
+                        textBottom = subItemBounds.BoundsImage.Top - context.ImagePadding.Top;
+                    }
+                    else {
+                        subItemBounds.BoundsImage = new Rectangle(slotLeft + (imageSlot.Width - imageSize.Width) / 2, middle - imageSize.Height / 2, imageSize.Width, imageSize.Height);
+                        if (right) cellRight = slotLeft - context.ImagePadding.Left;
+                        else x += imageSlot.Width + context.ImagePadding.Horizontal;
+                    }
                 }
                 Padding textPadding = context.Layout.TextPadding;
                 int textWidth = Math.Max(0, cellRight - x - textPadding.Horizontal);
-                subItemBounds.BoundsText = new Rectangle(x + textPadding.Left, inner.Top + textPadding.Top, textWidth, Math.Max(0, inner.Height - textPadding.Vertical));
+                subItemBounds.BoundsTextArea = new Rectangle(x + textPadding.Left, inner.Top + textPadding.Top, textWidth, Math.Max(0, textBottom - inner.Top - textPadding.Vertical));
+                if (subItem != null) MeasureText(subItemBounds, subItem);
                 if (index == 0 && !context.FullRow && subItem != null) {
                     // The selection ends with left-aligned text, else spans the cell.
-                    Rectangle text = subItemBounds.BoundsText;
+                    Rectangle text = subItemBounds.BoundsTextArea;
                     int textRight = subItem.AlignHorizontal == TextAlignmentHorizontal.Left ? text.Left + Math.Min(text.Width, MeasureWidth(subItem.DisplayText, subItem.Font)) : cellRight;
                     selectionRight = Math.Min(cellRight, textRight + textPadding.Right);
                 }
@@ -491,8 +509,21 @@ namespace ComponentOwl.BetterListView {
                 foreach (BetterListViewItem child in item.ChildItems) {
                     if (child.Visible) y = LayoutRows(context, group, child, level + 1, y);
                 }
+                // A parent combined with its children is selected as one block with them.
+                if (!item.AllowSelectChildItems) bounds.BoundsSelection = CombinedSelection(item, bounds.BoundsSelection);
             }
             return y;
+        }
+
+        // The selection area grown over the rows of the children shown below the item.
+        private Rectangle CombinedSelection(BetterListViewItem item, Rectangle selection) {
+            foreach (BetterListViewItem child in item.ChildItems) {
+                BetterListViewItemBounds childBounds;
+                if (!this.itemBounds.TryGetValue(child, out childBounds)) continue;
+                if (childBounds.BoundsSelection.Width > 0) selection = Rectangle.Union(selection, childBounds.BoundsSelection);
+                selection = CombinedSelection(child, selection);
+            }
+            return selection;
         }
 
         // SmallIcon, LargeIcon, Tiles and Thumbnails: equal cells flowing left to right, row by row.
@@ -511,6 +542,7 @@ namespace ComponentOwl.BetterListView {
                 bounds.BoundsInner = inner;
                 BetterListViewSubItemBounds subItemBounds = new BetterListViewSubItemBounds();
                 subItemBounds.BoundsOuter = bounds.BoundsOuter;
+                MeasureText(subItemBounds, item.SubItems[0]);
                 bounds.SubItemBounds.Add(subItemBounds);
                 Image image = item.Image;
                 Padding imagePadding = context.ImagePadding;
@@ -532,17 +564,18 @@ namespace ComponentOwl.BetterListView {
                         int lineHeight = context.LineHeight(item.Font);
                         int lines = Math.Max(1, Math.Min(Math.Min(item.SubItems.Count, context.Layout.MaximumTextLines), text.Height / Math.Max(1, lineHeight)));
                         int lineTop = text.Top + (text.Height - lines * lineHeight) / 2;
-                        subItemBounds.BoundsText = new Rectangle(text.Left, lineTop, text.Width, lineHeight);
+                        subItemBounds.BoundsTextArea = new Rectangle(text.Left, lineTop, text.Width, lineHeight);
                         for (int line = 1; line < lines; line++) {
                             BetterListViewSubItemBounds lineBounds = new BetterListViewSubItemBounds();
                             lineBounds.BoundsOuter = new Rectangle(text.Left, lineTop + line * lineHeight, text.Width, lineHeight);
                             lineBounds.BoundsInner = lineBounds.BoundsOuter;
-                            lineBounds.BoundsText = lineBounds.BoundsOuter;
+                            lineBounds.BoundsTextArea = lineBounds.BoundsOuter;
+                            MeasureText(lineBounds, item.SubItems[line]);
                             bounds.SubItemBounds.Add(lineBounds);
                         }
                     }
                     else {
-                        subItemBounds.BoundsText = text;
+                        subItemBounds.BoundsTextArea = text;
                     }
                     bounds.BoundsSelection = new Rectangle(subItemBounds.BoundsInner.Left, inner.Top, subItemBounds.BoundsInner.Width, inner.Height);
                 }
@@ -555,7 +588,7 @@ namespace ComponentOwl.BetterListView {
                         subItemBounds.BoundsImage = new Rectangle(slotLeft + (imageSlot.Width - imageSize.Width) / 2, y0 + imagePadding.Top + (imageSlot.Height - imageSize.Height) / 2, imageSize.Width, imageSize.Height);
                         y0 += imageSlot.Height + imagePadding.Vertical;
                     }
-                    subItemBounds.BoundsText = new Rectangle(inner.Left + textPadding.Left, y0 + textPadding.Top, Math.Max(0, inner.Width - textPadding.Horizontal), Math.Max(0, inner.Bottom - y0 - textPadding.Vertical));
+                    subItemBounds.BoundsTextArea = new Rectangle(inner.Left + textPadding.Left, y0 + textPadding.Top, Math.Max(0, inner.Width - textPadding.Horizontal), Math.Max(0, inner.Bottom - y0 - textPadding.Vertical));
                     PlaceCheckBox(context.ItemCheckBox(item), inner.Left, inner.Top + CheckBoxSize / 2, rect => bounds.BoundsCheckBox = rect);
                     bounds.BoundsSelection = inner;
                 }
@@ -563,6 +596,11 @@ namespace ComponentOwl.BetterListView {
                 y = spacing.Bottom;
             }
             return y;
+        }
+
+        // The painted text's place is measured in the text area when it is first asked for.
+        private void MeasureText(BetterListViewSubItemBounds subItemBounds, BetterListViewSubItem subItem) {
+            subItemBounds.TextMeasure = area => PaintedTextBounds(subItem, area);
         }
 
         private void AddItem(BetterListViewItem item, BetterListViewGroup group, BetterListViewItemBounds bounds) {
@@ -582,6 +620,11 @@ namespace ComponentOwl.BetterListView {
             if (kind == CheckBoxKind.None) return x;
             if (kind != CheckBoxKind.Space) setBounds(new Rectangle(x, middle - CheckBoxSize / 2, CheckBoxSize, CheckBoxSize));
             return x + CheckBoxSize + Gap;
+        }
+
+        // The sub-item's image goes below its text (Details view rows).
+        private static bool ImageBelow(BetterListViewSubItem subItem) {
+            return subItem != null && subItem.Image != null && subItem.AlignVerticalImage == BetterListViewImageAlignmentVertical.Below;
         }
 
         private static CheckBoxKind SubItemCheckBox(BetterListViewSubItem subItem) {
@@ -724,13 +767,15 @@ namespace ComponentOwl.BetterListView {
             }
 
             // Row height: custom, or the tallest of text (lines as the text holds, wrapped to the
-            // cell, up to the maximum when rows size to their text), image and check box, plus the
-            // inner padding.
+            // cell, up to the maximum when rows size to their text: in Details view with
+            // AutoSizeItemsInDetailsView or an item's own MaximumTextLines), image and check box,
+            // plus the inner padding.
             public int RowHeight(BetterListViewItem item, int level, int rowWidth) {
                 if (item.CustomHeight > 0) return item.CustomHeight;
-                bool autoSize = View != BetterListViewView.Details || this.listView.AutoSizeItemsInDetailsView;
+                bool autoSize = View != BetterListViewView.Details || this.listView.AutoSizeItemsInDetailsView || item.SubItems[0].HasOwnMaximumTextLines;
                 int cells = Math.Max(1, Columns.Count);
                 int text = 0;
+                int below = 0;
                 for (int index = 0; index < cells && index < item.SubItems.Count; index++) {
                     BetterListViewSubItem subItem = item.SubItems[index];
                     int maximumLines = Math.Max(1, subItem.MaximumTextLines);
@@ -749,8 +794,10 @@ namespace ComponentOwl.BetterListView {
                         lines = Math.Min(TextLines(subItem.DisplayText, subItem.Font, subItem.TextWrapping == BetterListViewTextWrapping.None ? 0 : width), maximumLines);
                     }
                     text = Math.Max(text, lines * LineHeight(subItem.Font));
+                    // An image below the text adds its height to the text's.
+                    if (ImageBelow(subItem)) below = Math.Max(below, lines * LineHeight(subItem.Font) + Layout.TextPadding.Vertical + (index == 0 ? ImageSlot.Height : subItem.Image.Height) + ImagePadding.Vertical);
                 }
-                int height = text + Layout.TextPadding.Vertical;
+                int height = Math.Max(text + Layout.TextPadding.Vertical, below);
                 if (ImageSlot.Height > 0) height = Math.Max(height, ImageSlot.Height + ImagePadding.Vertical);
                 if (this.listView.CheckBoxes != BetterListViewCheckBoxes.Hide) height = Math.Max(height, CheckBoxSize + 2);
                 if (Tree) height = Math.Max(height, ExpandButtonSlot);

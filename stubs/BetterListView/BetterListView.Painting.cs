@@ -163,9 +163,9 @@ namespace ComponentOwl.BetterListView {
 
             GraphicsState state = graphics.Save();
             graphics.SetClip(this.itemsRectangle, CombineMode.Intersect);
-            if (!ColorSortedColumn.IsEmpty && View == BetterListViewView.Details) {
+            if (!SortedColumnColor.IsEmpty && View == BetterListViewView.Details) {
                 // The cells of sorted columns are tinted under the items.
-                using (SolidBrush brush = new SolidBrush(ColorSortedColumn)) {
+                using (SolidBrush brush = new SolidBrush(SortedColumnColor)) {
                     foreach (BetterListViewSortInfo sortInfo in SortList) {
                         if (sortInfo.ColumnIndex < 0 || sortInfo.ColumnIndex >= Columns.Count) continue;
                         BetterListViewColumnHeaderBounds bounds;
@@ -208,6 +208,7 @@ namespace ComponentOwl.BetterListView {
                 foreach (BetterListViewColumnHeader column in this.layoutColumns) {
                     OnDrawColumnHeader(new BetterListViewDrawColumnHeaderEventArgs(graphics, column, this.columnBounds[column]));
                 }
+                DrawColumnDragMark(graphics);   // a dragged header (BetterListView.DragDrop.cs)
                 graphics.Restore(state);
             }
             Rectangle client = ClientRectangle;
@@ -277,7 +278,7 @@ namespace ComponentOwl.BetterListView {
                     : new[] { new Point(middle - 4, top), new Point(middle + 4, top), new Point(middle, top + 4) };
                 graphics.FillPolygon(SystemBrushes.ControlDark, glyph);
             }
-            DrawText(graphics, column.Text, column.Font, ForeColor, bounds.BoundsText, column.AlignHorizontal, column.AlignVertical, column.TextTrimming, LayoutColumns.MaximumTextLines, true, false);
+            DrawText(graphics, column.Text, column.Font, ForeColor, bounds.BoundsText, column.AlignHorizontal, column.AlignVertical, column.TextTrimming, ColumnTextLines(column), true, false);
         }
 
         /// <summary>Draws the default group header: expand button, image, text and separator.</summary>
@@ -294,7 +295,7 @@ namespace ComponentOwl.BetterListView {
             if (group.Image != null && !bounds.BoundsImage.IsEmpty) graphics.DrawImage(group.Image, bounds.BoundsImage);
             using (StringFormat format = CreateStringFormat(TextAlignmentHorizontal.Left, TextAlignmentVertical.Middle, TextTrimming.EllipsisCharacter, 1, false))
             using (SolidBrush brush = new SolidBrush(group.ForeColor)) {
-                graphics.DrawString(FirstLines(group.Header, 1), group.Font, brush, bounds.BoundsText, format);
+                graphics.DrawString(group.Header, group.Font, brush, bounds.BoundsText, format);
             }
             if (eventArgs.DrawSeparator) {
                 int left = bounds.BoundsText.Right + 2 * Gap;
@@ -335,13 +336,11 @@ namespace ComponentOwl.BetterListView {
                     DrawCheckBox(graphics, subItemBounds.BoundsCheckBox, subItem.CheckBoxAppearance == BetterListViewCheckBoxAppearance.RadioButton, subItem.Checked ? CheckState.Checked : CheckState.Unchecked, subItem.CheckEnabled);
                 }
                 if (eventArgs.DrawImage && subItem.Image != null && !subItemBounds.BoundsImage.IsEmpty) DrawItemImage(graphics, subItem.Image, subItemBounds.BoundsImage);
-                if (!eventArgs.DrawText || subItemBounds.BoundsText.Width <= 0 || subItemBounds.BoundsText.Height <= 0) continue;
+                Rectangle area = subItemBounds.BoundsTextArea;
+                if (!eventArgs.DrawText || area.Width <= 0 || area.Height <= 0) continue;
                 // Text of a tile after the first line is the sub-item's, in a paler colour.
                 Color foreColor = tiles && index > 0 ? SystemColors.GrayText : subItem.ForeColor;
-                bool centered = View == BetterListViewView.LargeIcon || View == BetterListViewView.Thumbnails;
-                TextAlignmentHorizontal alignHorizontal = centered ? TextAlignmentHorizontal.Center : subItem.AlignHorizontal;
-                TextAlignmentVertical alignVertical = centered ? TextAlignmentVertical.Top : subItem.AlignVertical;
-                DrawText(graphics, subItem.DisplayText, subItem.Font, foreColor, subItemBounds.BoundsText, alignHorizontal, alignVertical, subItem.TextTrimming, tiles ? 1 : subItem.MaximumTextLines, subItem.TextWrapping != BetterListViewTextWrapping.None, subItem.HotkeyPrefix);
+                DrawText(graphics, subItem.DisplayText, subItem.Font, foreColor, area, TextAlignHorizontal(subItem), TextAlignVertical(subItem), subItem.TextTrimming, tiles ? 1 : subItem.MaximumTextLines, subItem.TextWrapping != BetterListViewTextWrapping.None, subItem.HotkeyPrefix);
             }
             if (DrawItem != null) DrawItem(this, eventArgs);
         }
@@ -372,7 +371,7 @@ namespace ComponentOwl.BetterListView {
 
         // The insertion mark: a line before or after an item, or a frame around an item or group.
         private void DrawInsertionMark(Graphics graphics) {
-            BetterListViewInsertionMark mark = InsertionMark;
+            BetterListViewInsertionMark mark = DragInsertionMark ?? InsertionMark;   // while items are dragged: where they go (BetterListView.DragDrop.cs)
             if (mark == null || mark.Location == null || mark.Location.Address == null) return;
             BetterListViewAddress address = mark.Location.Address;
             Rectangle outer;
@@ -479,12 +478,65 @@ namespace ComponentOwl.BetterListView {
             }
         }
 
+        // Text is centred below the image in the LargeIcon and Thumbnails views, else aligned as the sub-item says.
+        private TextAlignmentHorizontal TextAlignHorizontal(BetterListViewSubItem subItem) {
+            return View == BetterListViewView.LargeIcon || View == BetterListViewView.Thumbnails ? TextAlignmentHorizontal.Center : subItem.AlignHorizontal;
+        }
+
+        private TextAlignmentVertical TextAlignVertical(BetterListViewSubItem subItem) {
+            return View == BetterListViewView.LargeIcon || View == BetterListViewView.Thumbnails ? TextAlignmentVertical.Top : subItem.AlignVertical;
+        }
+
+        // Where the painted text of a sub-item lies in its text area (see OnDrawItem).
+        internal Rectangle PaintedTextBounds(BetterListViewSubItem subItem, Rectangle area) {
+            int lines = View == BetterListViewView.Tiles ? 1 : subItem.MaximumTextLines;
+            return PaintedTextBounds(subItem.DisplayText, subItem.Font, area, TextAlignHorizontal(subItem), TextAlignVertical(subItem), lines, subItem.TextWrapping != BetterListViewTextWrapping.None, subItem.HotkeyPrefix);
+        }
+
+        // Where DrawText puts the text: the same lines, measured and aligned in the bounds.
+        private static Rectangle PaintedTextBounds(string text, Font font, Rectangle bounds, TextAlignmentHorizontal alignHorizontal, TextAlignmentVertical alignVertical, int maximumLines, bool wrap, bool hotkeyPrefix) {
+            if (string.IsNullOrEmpty(text) || bounds.Width <= 0 || bounds.Height <= 0) return Rectangle.Empty;
+            int lineHeight = MeasureLineHeight(font);
+            int lines = Math.Max(1, Math.Min(maximumLines, bounds.Height / lineHeight));
+            wrap = wrap && lines > 1;
+            string shownText = FirstLines(text, lines);
+            string[] shown = shownText.Split('\n');
+            int height = (wrap ? lines : shown.Length) * lineHeight;
+            int spare = bounds.Height - height;
+            int top = bounds.Top + (alignVertical == TextAlignmentVertical.Top ? 0 : alignVertical == TextAlignmentVertical.Bottom ? spare : spare / 2);
+            Size size;
+            using (StringFormat format = CreateStringFormat(TextAlignmentHorizontal.Left, TextAlignmentVertical.Top, TextTrimming.None, 0, hotkeyPrefix)) {
+                if (wrap) {
+                    SizeF measured = measureGraphics.MeasureString(shownText, font, bounds.Width, format);
+                    size = new Size(Math.Min(bounds.Width, (int)Math.Ceiling(measured.Width)), Math.Min(height, (int)Math.Ceiling(measured.Height)));
+                    top += alignVertical == TextAlignmentVertical.Top ? 0 : alignVertical == TextAlignmentVertical.Bottom ? height - size.Height : (height - size.Height) / 2;
+                }
+                else {
+                    format.FormatFlags |= StringFormatFlags.NoWrap;
+                    int width = 0;
+                    foreach (string line in shown) {
+                        width = Math.Max(width, (int)Math.Ceiling(measureGraphics.MeasureString(line.TrimEnd('\r'), font, new PointF(0, 0), format).Width));
+                    }
+                    size = new Size(Math.Min(bounds.Width, width), height);
+                }
+            }
+            int left = bounds.Left + (alignHorizontal == TextAlignmentHorizontal.Center ? (bounds.Width - size.Width) / 2 : alignHorizontal == TextAlignmentHorizontal.Right ? bounds.Width - size.Width : 0);
+            return new Rectangle(left, top, size.Width, size.Height);
+        }
+
         // Draws up to the given number of lines of text (as many as the bounds hold), aligned in the
         // bounds. Wrapped text goes in one box whose last line is trimmed; text that does not wrap is
         // drawn line by line, each line trimmed on its own (or clipped, without trimming).
         private static void DrawText(Graphics graphics, string text, Font font, Color color, Rectangle bounds, TextAlignmentHorizontal alignHorizontal, TextAlignmentVertical alignVertical, TextTrimming trimming, int maximumLines, bool wrap, bool hotkeyPrefix) {
             if (string.IsNullOrEmpty(text) || bounds.Width <= 0) return;
             int lineHeight = MeasureLineHeight(font);
+            if (font.Underline) {
+                // Mono's GDI+ leaves the underline out; it is drawn here under a one-line text.
+                Rectangle painted = PaintedTextBounds(text, font, bounds, alignHorizontal, alignVertical, maximumLines, wrap, hotkeyPrefix);
+                if (painted.Height <= lineHeight) {
+                    using (Pen pen = new Pen(color)) graphics.DrawLine(pen, painted.Left + 1, painted.Top + lineHeight * 4 / 5, painted.Right - 2, painted.Top + lineHeight * 4 / 5);
+                }
+            }
             int lines = Math.Max(1, Math.Min(maximumLines, bounds.Height / lineHeight));
             wrap = wrap && lines > 1;
             string shownText = FirstLines(text, lines);

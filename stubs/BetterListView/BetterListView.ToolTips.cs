@@ -138,7 +138,7 @@ namespace ComponentOwl.BetterListView {
             BetterListViewColumnHeaderBounds bounds = GetBounds(column);
             if (bounds == null) return null;
             Rectangle outer = bounds.BoundsOuter;
-            Rectangle text = TextExtent(column.Text, column.Font, bounds.BoundsText, column.AlignHorizontal, column.AlignVertical, Math.Max(1, LayoutColumns.MaximumTextLines));
+            Rectangle text = TextExtent(column.Text, column.Font, bounds.BoundsText, column.AlignHorizontal, column.AlignVertical, ColumnTextLines(column));
             // The sort glyph painted at the top centre of a sorted column.
             Rectangle sortGlyph = Rectangle.Empty;
             foreach (BetterListViewSortInfo sortInfo in SortList) {
@@ -157,13 +157,11 @@ namespace ComponentOwl.BetterListView {
             if (bounds.SubItemBounds.Count == 0) return null;
             BetterListViewSubItem subItem = item.SubItems[0];
             BetterListViewSubItemBounds cell = bounds.SubItemBounds[0];
-            Rectangle text = TextExtent(subItem.DisplayText, subItem.Font, cell.BoundsText, subItem.AlignHorizontal, subItem.AlignVertical, TextLines(subItem, cell.BoundsText));
-            return FindToolTip(subItem.ToolTips, point, bounds.BoundsInner.Location, bounds.BoundsOuter, text, cell.BoundsImage, bounds.BoundsCheckBox, bounds.BoundsExpandButton, Rectangle.Empty, bounds.BoundsOuter);
+            return FindToolTip(subItem.ToolTips, point, bounds.BoundsInner.Location, bounds.BoundsOuter, cell.BoundsText, cell.BoundsImage, bounds.BoundsCheckBox, bounds.BoundsExpandButton, Rectangle.Empty, bounds.BoundsOuter);
         }
 
         private ToolTipTarget FindSubItemToolTip(BetterListViewSubItem subItem, BetterListViewSubItemBounds cell, Point point) {
-            Rectangle text = TextExtent(subItem.DisplayText, subItem.Font, cell.BoundsText, subItem.AlignHorizontal, subItem.AlignVertical, TextLines(subItem, cell.BoundsText));
-            return FindToolTip(subItem.ToolTips, point, cell.BoundsInner.Location, cell.BoundsOuter, text, cell.BoundsImage, cell.BoundsCheckBox, Rectangle.Empty, Rectangle.Empty, cell.BoundsOuter);
+            return FindToolTip(subItem.ToolTips, point, cell.BoundsInner.Location, cell.BoundsOuter, cell.BoundsText, cell.BoundsImage, cell.BoundsCheckBox, Rectangle.Empty, Rectangle.Empty, cell.BoundsOuter);
         }
 
         // The first tooltip of the element whose part holds the point; the small parts come before
@@ -214,11 +212,6 @@ namespace ComponentOwl.BetterListView {
             }
             if (area.Width <= 0 || area.Height <= 0 || !area.Contains(point) || string.IsNullOrEmpty(info.Text)) return null;
             return new ToolTipTarget { Info = info, Area = area };
-        }
-
-        // Lines of text painted for a sub-item (see OnDrawItem).
-        private int TextLines(BetterListViewSubItem subItem, Rectangle boundsText) {
-            return View == BetterListViewView.Tiles ? 1 : Math.Max(1, Math.Min(subItem.MaximumTextLines, boundsText.Height / MeasureLineHeight(subItem.Font)));
         }
 
         // Where the text painted into the bounds actually lies.

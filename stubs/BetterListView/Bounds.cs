@@ -1,6 +1,7 @@
 // Part of the stand-in for the list view library that the samples call: the bounds objects that
 // the layout hands out (items, sub-items, groups, column headers), the item state, invalidation
 // and hit-test results, and the Painter helper. All rectangles are in client coordinates.
+using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
@@ -59,8 +60,25 @@ namespace ComponentOwl.BetterListView {
         /// <summary>The content area of the cell (after indent, expand button and check box).</summary>
         public Rectangle BoundsInner { get; internal set; }
 
-        /// <summary>Where the text is drawn.</summary>
-        public Rectangle BoundsText { get; internal set; }
+        private Rectangle boundsText;
+        private bool boundsTextKnown;
+
+        /// <summary>Where the painted text lies (empty without text), measured when first asked for.</summary>
+        public Rectangle BoundsText {
+            get {
+                if (!this.boundsTextKnown) {
+                    this.boundsText = this.TextMeasure != null ? this.TextMeasure(this.BoundsTextArea) : Rectangle.Empty;
+                    this.boundsTextKnown = true;
+                }
+                return this.boundsText;
+            }
+        }
+
+        /// <summary>The room the text is drawn and aligned in.</summary>
+        internal Rectangle BoundsTextArea { get; set; }
+
+        /// <summary>Gives the painted text's place in a text area.</summary>
+        internal Func<Rectangle, Rectangle> TextMeasure { get; set; }
 
         internal Rectangle BoundsOuter { get; set; }
 
@@ -70,7 +88,8 @@ namespace ComponentOwl.BetterListView {
 
         internal void Offset(int dx, int dy) {
             this.BoundsInner = BetterListViewItemBounds.Moved(this.BoundsInner, dx, dy);
-            this.BoundsText = BetterListViewItemBounds.Moved(this.BoundsText, dx, dy);
+            this.boundsText = BetterListViewItemBounds.Moved(this.boundsText, dx, dy);
+            this.BoundsTextArea = BetterListViewItemBounds.Moved(this.BoundsTextArea, dx, dy);
             this.BoundsOuter = BetterListViewItemBounds.Moved(this.BoundsOuter, dx, dy);
             this.BoundsImage = BetterListViewItemBounds.Moved(this.BoundsImage, dx, dy);
             this.BoundsCheckBox = BetterListViewItemBounds.Moved(this.BoundsCheckBox, dx, dy);

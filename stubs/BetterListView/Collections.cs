@@ -395,6 +395,25 @@ namespace ComponentOwl.BetterListView {
             }
         }
 
+        // Column reordering: the cell moves with its column (missing cells before it are added
+        // empty; an item without cells at either place is left as it is).
+        internal void Move(int indexSource, int indexTarget) {
+            if (Math.Min(indexSource, indexTarget) >= list.Count) {
+                return;
+            }
+            while (list.Count <= Math.Max(indexSource, indexTarget)) {
+                Add(new BetterListViewSubItem());
+            }
+            BetterListViewSubItem subItem = list[indexSource];
+            list.RemoveAt(indexSource);
+            list.Insert(indexTarget, subItem);
+            for (int i = 0; i < list.Count; i++) {
+                list[i].index = i;
+                list[i].displayText = null;
+            }
+            ownerItem.Refresh();
+        }
+
         public IEnumerator<BetterListViewSubItem> GetEnumerator() {
             for (int i = 0; i < list.Count; i++) {
                 yield return list[i];

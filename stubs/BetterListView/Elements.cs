@@ -616,6 +616,11 @@ namespace ComponentOwl.BetterListView {
             }
         }
 
+        // True when MaximumTextLines is the sub-item's own value.
+        internal bool HasOwnMaximumTextLines {
+            get { return maximumTextLines > 0; }
+        }
+
         // Own value, else the current layout's default.
         public TextTrimming TextTrimming {
             get {

@@ -104,7 +104,7 @@ namespace ComponentOwl.BetterListView {
         }
 
         public void SetSize(BetterListViewSubItem subItem, BetterListViewEmbeddedControlPlacement placement) {
-            Bounds = placement.GetBounds(PreferredSize);
+            Bounds = placement.GetBounds(new Size(Math.Max(placement.BoundsText.Width, PreferredSize.Width), PreferredSize.Height));
         }
 
         protected override bool IsInputKey(Keys keyData) {
@@ -175,6 +175,8 @@ namespace ComponentOwl.BetterListView {
 
     // The label is the date as short date text (DateTime.Parse reads it back).
     public class BetterListViewDateTimePickerEmbeddedControl : DateTimePicker, IBetterListViewEmbeddedControl {
+        private bool calendarShown;   // the focus is in the drop-down calendar, not gone
+
         public BetterListViewDateTimePickerEmbeddedControl() {
             Format = DateTimePickerFormat.Short;
         }
@@ -221,9 +223,34 @@ namespace ComponentOwl.BetterListView {
             EmbeddedControlKeys.Handle(this, e, RequestAccept, RequestCancel);
         }
 
+        // A press on the drop-down button opens the calendar (Mono raises no DropDown).
+        protected override void OnMouseDown(MouseEventArgs e) {
+            if (e.Button == MouseButtons.Left && e.X >= Width - Math.Max(SystemInformation.VerticalScrollBarWidth, Height)) {
+                calendarShown = true;
+            }
+            base.OnMouseDown(e);
+        }
+
+        protected override void OnGotFocus(EventArgs e) {
+            calendarShown = false;
+            base.OnGotFocus(e);
+        }
+
+        protected override void OnDropDown(EventArgs eventargs) {
+            calendarShown = true;
+            base.OnDropDown(eventargs);
+        }
+
+        protected override void OnCloseUp(EventArgs eventargs) {
+            calendarShown = false;
+            base.OnCloseUp(eventargs);
+        }
+
         protected override void OnLostFocus(EventArgs e) {
             base.OnLostFocus(e);
-            EmbeddedControlKeys.Raise(this, RequestAccept);
+            if (!calendarShown) {
+                EmbeddedControlKeys.Raise(this, RequestAccept);
+            }
         }
     }
 

@@ -17,8 +17,9 @@ namespace ComponentOwl.BetterListView {
         public bool OrderAscending { get; private set; }
     }
 
-    // Compares items column by column along the sort list: by SubItem.Key for KeyComparer
-    // columns, by text otherwise.
+    // Compares items column by column along the sort list: by SubItem.Key where both cells have
+    // one (numbers and dates by value) and always for KeyComparer columns, else (and on equal
+    // keys) by text.
     public class BetterListViewItemComparer : IComparer<BetterListViewItem>, IComparer {
         private readonly List<BetterListViewSortInfo> sortInfos = new List<BetterListViewSortInfo>();
         private readonly List<BetterListViewSortMethod> sortMethods = new List<BetterListViewSortMethod>();
@@ -59,14 +60,13 @@ namespace ComponentOwl.BetterListView {
                 BetterListViewSubItem subItemB = column >= 0 && column < itemB.SubItems.Count ? itemB.SubItems[column] : null;
                 string textA = subItemA != null ? subItemA.Text : string.Empty;
                 string textB = subItemB != null ? subItemB.Text : string.Empty;
-                int result;
-                if (sortMethods[i] == BetterListViewSortMethod.KeyComparer) {
-                    result = CompareKeys(subItemA != null ? subItemA.Key : null, subItemB != null ? subItemB.Key : null);
-                    if (result == 0) {
-                        result = CompareText(textA, textB);
-                    }
+                object keyA = subItemA != null ? subItemA.Key : null;
+                object keyB = subItemB != null ? subItemB.Key : null;
+                int result = 0;
+                if (sortMethods[i] == BetterListViewSortMethod.KeyComparer || (keyA != null && keyB != null)) {
+                    result = CompareKeys(keyA, keyB);
                 }
-                else {
+                if (result == 0) {
                     result = CompareText(textA, textB);
                 }
                 if (result != 0) {

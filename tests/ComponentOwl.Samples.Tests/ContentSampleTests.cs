@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -92,8 +93,10 @@ namespace ComponentOwl.Samples.Tests {
                 Edit(listView, listView.BeginEdit, "WXGA-2");
                 Assert.Equal("WXGA-2", view[2]["Code"]);
                 BetterListViewSubItem aspectRatio = listView.Items[2].SubItems[2];
-                MethodInfo beginEditCore = typeof(BetterListView.BetterListView).GetMethod("BeginEditCore", BindingFlags.Instance | BindingFlags.NonPublic);
-                List<string> dialogs = CloseDialogs(form, () => Edit(listView, () => beginEditCore.Invoke(listView, new object[] { aspectRatio }), "16:10"));
+                // The sample edits on a double click (its LabelEditActivation), here on the aspect ratio cell.
+                Rectangle aspectRatioText = aspectRatio.Item.Bounds.SubItemBounds[2].BoundsText;
+                Point aspectRatioCell = new Point(aspectRatioText.Left + aspectRatioText.Width / 2, aspectRatioText.Top + aspectRatioText.Height / 2);
+                List<string> dialogs = CloseDialogs(form, () => Edit(listView, () => UserInput.DoubleClick(listView, aspectRatioCell), "16:10"));
                 Assert.Empty(dialogs);
                 Assert.Equal("16:10", view[2]["AspectRatioDisplay"]);
                 Assert.Equal("16:10", grid.Rows[2].Cells["AspectRatioDisplay"].Value);

@@ -210,7 +210,7 @@ namespace ComponentOwl.Samples.Tests {
                 BetterListViewItem topLeft = textGroup.Items[0], middleCenter = textGroup.Items[1], bottomRight = textGroup.Items[2];
                 using (Bitmap bitmap = Paint(listView)) {
                     foreach (BetterListViewItem item in new[] { topLeft, middleCenter, bottomRight }) {
-                        Rectangle text = item.Bounds.SubItemBounds[0].BoundsText;
+                        Rectangle text = item.Bounds.SubItemBounds[0].BoundsTextArea;
                         Tuple<int, int> ink = InkSpan(bitmap, text);
                         int before = ink.Item1 - text.Left, after = text.Right - 1 - ink.Item2;
                         if (item == topLeft) Assert.InRange(before, 0, 5);

@@ -23,6 +23,37 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
       Raise(control, "OnMouseClick", args)
     End Sub
 
+    ''' <summary>
+    '''  A double click with the left button; the pointer is put there meanwhile, as handlers read Control.MousePosition.
+    ''' </summary>
+    Public Sub DoubleClick(ByVal control As Control, ByVal location As Point)
+      Dim pointer As Point = Cursor.Position
+      If control.IsHandleCreated Then
+        Cursor.Position = control.PointToScreen(location)
+      End If
+      Click(control, location)
+      Dim args As New MouseEventArgs(MouseButtons.Left, 2, location.X, location.Y, 0)
+      Raise(control, "OnMouseDown", args)
+      Raise(control, "OnDoubleClick", args)
+      Raise(control, "OnMouseDoubleClick", args)
+      Raise(control, "OnMouseUp", args)
+      ' The pointer goes back, so that it hovers nothing of the tests that follow.
+      Cursor.Position = pointer
+    End Sub
+
+    ''' <summary>
+    '''  A drag with the left button from one point of the control to another: down, moves, up.
+    ''' </summary>
+    Public Sub Drag(ByVal control As Control, ByVal startPoint As Point, ByVal endPoint As Point)
+      Raise(control, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, startPoint.X, startPoint.Y, 0))
+      Const steps As Integer = 4
+      For i As Integer = 1 To steps
+        Dim point As New Point(startPoint.X + (endPoint.X - startPoint.X) * i \ steps, startPoint.Y + (endPoint.Y - startPoint.Y) * i \ steps)
+        Raise(control, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, point.X, point.Y, 0))
+      Next
+      Raise(control, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, endPoint.X, endPoint.Y, 0))
+    End Sub
+
     Public Sub Key(ByVal control As Control, ByVal keyData As Keys)
       Raise(control, "OnKeyDown", New KeyEventArgs(keyData))
       Raise(control, "OnKeyUp", New KeyEventArgs(keyData))

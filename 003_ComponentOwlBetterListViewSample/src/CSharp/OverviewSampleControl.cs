@@ -364,18 +364,20 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
         /// ancestor. Example: 20, 45 and 7 give 72 / 3 = 24.
         /// </summary>
         private static void UpdatePercentageFromChildren(BetterListViewItem item, int indexColumnPercentage) {
-            if (item.ChildItems.Count != 0) {
-                int percentageSum = 0;
-                foreach (BetterListViewItem childItem in item.ChildItems) {
-                    // A child without this sub-item adds nothing to the sum but still counts in
-                    // the divisor.
-                    if (indexColumnPercentage < childItem.SubItems.Count) {
-                        // Unboxing requires Key to hold a short exactly; an int would throw
-                        // InvalidCastException.
-                        percentageSum += (short)childItem.SubItems[indexColumnPercentage].Key;
-                    }
+            int percentageSum = 0;
+            int percentageCount = 0;
+            foreach (BetterListViewItem childItem in item.ChildItems) {
+                // Only children with this sub-item are averaged (a notes item has none). A task
+                // without such children keeps its own percentage.
+                if (indexColumnPercentage < childItem.SubItems.Count) {
+                    // Unboxing requires Key to hold a short exactly; an int would throw
+                    // InvalidCastException.
+                    percentageSum += (short)childItem.SubItems[indexColumnPercentage].Key;
+                    percentageCount++;
                 }
-                item.SubItems[indexColumnPercentage].Key = (short)(percentageSum / item.ChildItems.Count);
+            }
+            if (percentageCount != 0) {
+                item.SubItems[indexColumnPercentage].Key = (short)(percentageSum / percentageCount);
             }
             if (item.ParentItem != null) {
                 UpdatePercentageFromChildren(item.ParentItem, indexColumnPercentage);

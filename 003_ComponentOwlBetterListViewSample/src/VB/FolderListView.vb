@@ -320,8 +320,10 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 				Dim subItem As FolderListViewItem
 				For Each subItem In item.ChildItems
 					If Not System.IO.Directory.Exists(subItem.FullPath) Then
-						UpdateItemIcon(subItem)
-						AddDirectories(subItem)
+						' A child folder that has gone (renamed or replaced) means the item's
+						' folders changed: the item loads them again.
+						UpdateItemIcon(item)
+						AddDirectories(item)
 						Exit For
 					End If
 				Next
