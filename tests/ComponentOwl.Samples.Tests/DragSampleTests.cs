@@ -15,26 +15,6 @@ namespace ComponentOwl.Samples.Tests {
     /// each shown in a form as the gallery shows it.
     /// </summary>
     public class DragSampleTests {
-        // The sample's content (else its list view) and its options panel, in a form on the screen.
-        private static Form ShowSample(SampleControl sample, int height = 300) {
-            Size size = new Size(Math.Max(sample.Width, 400), Math.Max(sample.Height, height));
-            var form = new Form { ClientSize = new Size(size.Width + 280, size.Height), StartPosition = FormStartPosition.Manual, Location = new Point(0, 0) };
-            Control content = sample.ContentControl ?? sample.Component;
-            content.Bounds = new Rectangle(0, 0, size.Width, size.Height);
-            form.Controls.Add(content);
-            if (sample.OptionsControl != null) {
-                sample.OptionsControl.Location = new Point(size.Width + 8, 0);
-                form.Controls.Add(sample.OptionsControl);
-            }
-            form.Show();
-            Application.DoEvents();
-            return form;
-        }
-
-        private static T Named<T>(Control parent, string name) where T : Control {
-            return GalleryTests.Find<T>(parent).Single(control => control.Name == name);
-        }
-
         private static string[] Texts(IEnumerable<BetterListViewItem> items) {
             return items.Select(item => item.Text).ToArray();
         }
@@ -48,8 +28,8 @@ namespace ComponentOwl.Samples.Tests {
         public void ItemsDraggedToTheOtherListArriveAsTheChosenEffectSays() {
             var sample = new DragDropSampleControl();
             var custom = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample)) {
-                var predefined = Named<BetterListView.BetterListView>(sample.ContentControl, "listViewPredefined");
+            using (SampleHost.Show(sample)) {
+                var predefined = SampleHost.Named<BetterListView.BetterListView>(sample.ContentControl, "listViewPredefined");
                 BetterListViewItem train = predefined.Items[0];
 
                 // Train leaves the predefined list and is dropped on the lower half of Green: no modifier key,
@@ -68,7 +48,7 @@ namespace ComponentOwl.Samples.Tests {
 
                 // Without Move among the custom list's allowed effects (its options panel), the move the sample
                 // chooses is refused: nothing arrives, nothing leaves.
-                UserInput.Click(Named<CheckBox>(sample.OptionsControl, "checkBoxEffectMove"), new Point(5, 5));
+                UserInput.Click(SampleHost.Named<CheckBox>(sample.OptionsControl, "checkBoxEffectMove"), new Point(5, 5));
                 Assert.Equal(DragDropEffects.Copy, custom.AllowedDragEffects);
                 from = TextMiddle(custom.Items[0]);
                 UserInput.Drag(custom, from, new Point(-40, from.Y));
@@ -84,10 +64,10 @@ namespace ComponentOwl.Samples.Tests {
         public void ReorderingKeepsItemGroupsWhenTheOptionSaysSo() {
             var sample = new ItemReorderSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 500)) {
+            using (SampleHost.Show(sample, 0, 500)) {
                 var reorders = new List<string>();
                 listView.ItemReorder += (sender, e) => reorders.Add(string.Join(",", Texts(e.SourceItems)) + "@" + e.TargetAddress.Index);
-                UserInput.Click(Named<CheckBox>(sample.OptionsControl, "checkBoxKeepGroups"), new Point(5, 5));
+                UserInput.Click(SampleHost.Named<CheckBox>(sample.OptionsControl, "checkBoxKeepGroups"), new Point(5, 5));
                 Assert.Equal(BetterListViewItemReorderOptions.KeepItemGroups, listView.ItemReorderOptions);
                 BetterListViewItem alpha = listView.Items[0], bravo = listView.Items[1], echo = listView.Items[4];
                 BetterListViewGroup firstGroup = listView.Groups[0];
@@ -113,9 +93,9 @@ namespace ComponentOwl.Samples.Tests {
         public void TheInsertionMarkIsDrawnWhereTheOptionsPlaceIt() {
             var sample = new InsertionMarkSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample)) {
-                Named<ComboBox>(sample.OptionsControl, "comboBoxInsertionMarkPlacement").SelectedIndex = (int) InsertionMarkPlacement.BeforeFirstChild;
-                UserInput.Click(Named<CheckBox>(sample.OptionsControl, "checkBoxCustomColor"), new Point(5, 5));
+            using (SampleHost.Show(sample)) {
+                SampleHost.Named<ComboBox>(sample.OptionsControl, "comboBoxInsertionMarkPlacement").SelectedIndex = (int) InsertionMarkPlacement.BeforeFirstChild;
+                UserInput.Click(SampleHost.Named<CheckBox>(sample.OptionsControl, "checkBoxCustomColor"), new Point(5, 5));
                 BetterListViewItem firstChild = listView.Items[1].ChildItems[0];
                 Assert.Same(firstChild, listView.InsertionMark.Location.Address.Item);
                 Assert.Equal(BetterListViewDropPart.BeforeItem, listView.InsertionMark.Location.DropPart);
@@ -130,7 +110,7 @@ namespace ComponentOwl.Samples.Tests {
                 }
 
                 // Not enabled: drawn grey.
-                UserInput.Click(Named<CheckBox>(sample.OptionsControl, "checkBoxEnabled"), new Point(5, 5));
+                UserInput.Click(SampleHost.Named<CheckBox>(sample.OptionsControl, "checkBoxEnabled"), new Point(5, 5));
                 using (Bitmap bitmap = Paint(listView))
                     Assert.Equal(SystemColors.GrayText.ToArgb(), bitmap.GetPixel(row.Left + 200, row.Top + 1).ToArgb());
             }

@@ -14,22 +14,7 @@ namespace ComponentOwl.Samples.Tests {
     /// </summary>
     public class EditingSampleTests {
         private static Form ShowSample(SampleControl sample) {
-            Size size = new Size(Math.Max(sample.Width, 520), Math.Max(sample.Height, 360));
-            var form = new Form { ClientSize = new Size(size.Width + 280, size.Height), StartPosition = FormStartPosition.Manual, Location = new Point(0, 0) };
-            Control content = sample.ContentControl ?? sample.Component;
-            content.Bounds = new Rectangle(0, 0, size.Width, size.Height);
-            form.Controls.Add(content);
-            if (sample.OptionsControl != null) {
-                sample.OptionsControl.Location = new Point(size.Width + 8, 0);
-                form.Controls.Add(sample.OptionsControl);
-            }
-            form.Show();
-            Application.DoEvents();
-            return form;
-        }
-
-        private static Point Middle(Rectangle rectangle) {
-            return new Point(rectangle.Left + rectangle.Width / 2, rectangle.Top + rectangle.Height / 2);
+            return SampleHost.Show(sample, Math.Max(sample.Width, 520), Math.Max(sample.Height, 360));
         }
 
         private static T Find<T>(Control parent, string text) where T : Control {
@@ -37,11 +22,11 @@ namespace ComponentOwl.Samples.Tests {
         }
 
         private static void ClickHeader(BetterListView.BetterListView listView, int column) {
-            UserInput.Click(listView, Middle(listView.GetBounds(listView.Columns[column]).BoundsOuter));
+            UserInput.Click(listView, UserInput.Middle(listView.GetBounds(listView.Columns[column]).BoundsOuter));
         }
 
         private static void ClickCell(BetterListView.BetterListView listView, BetterListViewItem item, int column) {
-            UserInput.Click(listView, Middle(item.Bounds.SubItemBounds[column].BoundsText));
+            UserInput.Click(listView, UserInput.Middle(item.Bounds.SubItemBounds[column].BoundsText));
         }
 
         // The editor the list shows (none: null); the scroll bar is no editor.
@@ -71,7 +56,7 @@ namespace ComponentOwl.Samples.Tests {
                 // The sample's check box comparer: checking an item brings it to the top (the sample's ItemChecked handler sorts).
                 UserInput.Click(Find<RadioButton>(options, "Custom (check box comparison)"), new Point(5, 5));
                 BetterListViewItem munich = listView.Items.Single(item => item.Text == "Munich");
-                UserInput.Click(listView, Middle(munich.Bounds.BoundsCheckBox));
+                UserInput.Click(listView, UserInput.Middle(munich.Bounds.BoundsCheckBox));
                 Assert.Equal(new[] { "Munich", "2001: A Space Odyssey", "2012" }, Titles(listView).Take(3));
 
                 // Duration: the checked item first, then by the minutes (the Key), not by the text ("98 min" after "188 min").
@@ -161,7 +146,7 @@ namespace ComponentOwl.Samples.Tests {
                 BetterListViewItem task = listView.Items[2];
                 Assert.Equal("Fix issues no. 314 - 316", task.Text);
                 Assert.Equal(CheckState.Indeterminate, task.CheckState);
-                Func<BetterListViewItem, Point> box = item => Middle(item.Bounds.BoundsCheckBox);
+                Func<BetterListViewItem, Point> box = item => UserInput.Middle(item.Bounds.BoundsCheckBox);
 
                 // One subtask still open: the task stays indeterminate; all done: the task is checked.
                 UserInput.Click(listView, box(task.ChildItems[0]));

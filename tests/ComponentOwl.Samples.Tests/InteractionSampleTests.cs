@@ -16,41 +16,17 @@ namespace ComponentOwl.Samples.Tests {
     /// gallery shows it.
     /// </summary>
     public class InteractionSampleTests {
-        // The sample's content (else its list view) and its options panel, in a form on the screen.
-        private static Form ShowSample(SampleControl sample, int width = 0, int height = 0) {
-            Size size = new Size(width > 0 ? width : Math.Max(sample.Width, 400), height > 0 ? height : Math.Max(sample.Height, 300));
-            var form = new Form { ClientSize = new Size(size.Width + 280, size.Height), StartPosition = FormStartPosition.Manual, Location = new Point(0, 0) };
-            Control content = sample.ContentControl ?? sample.Component;
-            content.Bounds = new Rectangle(0, 0, size.Width, size.Height);
-            form.Controls.Add(content);
-            if (sample.OptionsControl != null) {
-                sample.OptionsControl.Location = new Point(size.Width + 8, 0);
-                form.Controls.Add(sample.OptionsControl);
-            }
-            form.Show();
-            Application.DoEvents();
-            return form;
-        }
-
-        private static T Named<T>(Control parent, string name) where T : Control {
-            return GalleryTests.Find<T>(parent).Single(control => control.Name == name);
-        }
-
-        private static Point Middle(Rectangle rectangle) {
-            return new Point(rectangle.Left + rectangle.Width / 2, rectangle.Top + rectangle.Height / 2);
-        }
-
         // A click on the middle of the item's text.
         private static void ClickItem(BetterListView.BetterListView listView, BetterListViewItem item) {
-            UserInput.Click(listView, Middle(item.Bounds.SubItemBounds[0].BoundsText));
+            UserInput.Click(listView, UserInput.Middle(item.Bounds.SubItemBounds[0].BoundsText));
         }
 
         private static void ClickCheckBox(BetterListView.BetterListView listView, BetterListViewItem item) {
-            UserInput.Click(listView, Middle(item.Bounds.BoundsCheckBox));
+            UserInput.Click(listView, UserInput.Middle(item.Bounds.BoundsCheckBox));
         }
 
         private static void ClickExpandButton(BetterListView.BetterListView listView, BetterListViewItem item) {
-            UserInput.Click(listView, Middle(item.Bounds.BoundsExpandButton));
+            UserInput.Click(listView, UserInput.Middle(item.Bounds.BoundsExpandButton));
         }
 
         // The list view as it paints itself.
@@ -84,7 +60,7 @@ namespace ComponentOwl.Samples.Tests {
         public void BackgroundImageFollowsTheAlignmentLayoutAndOpacityOptions() {
             var sample = new BackgroundImageSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 600, 500)) {
+            using (SampleHost.Show(sample, 600, 500)) {
                 Control options = sample.OptionsControl;
                 // The image (256 px, grey) starts in the bottom right corner, faint.
                 Assert.Equal(ContentAlignment.BottomRight, listView.BackgroundImageAlignment);
@@ -96,8 +72,8 @@ namespace ComponentOwl.Samples.Tests {
                     Assert.InRange(faint.R, 225, 254);
                 }
 
-                UserInput.Click(Named<RadioButton>(options, "radioButtonAlignmentTopLeft"), new Point(5, 5));
-                Named<TrackBar>(options, "trackBarOpacity").Value = 255;
+                UserInput.Click(SampleHost.Named<RadioButton>(options, "radioButtonAlignmentTopLeft"), new Point(5, 5));
+                SampleHost.Named<TrackBar>(options, "trackBarOpacity").Value = 255;
                 Assert.Equal(ContentAlignment.TopLeft, listView.BackgroundImageAlignment);
                 Assert.Equal(255, listView.BackgroundImageOpacity);
                 using (Bitmap bitmap = Paint(listView)) {
@@ -105,7 +81,7 @@ namespace ComponentOwl.Samples.Tests {
                     Assert.Equal(SystemColors.Window.ToArgb(), bitmap.GetPixel(listView.Width - 20, listView.Height - 20).ToArgb());
                 }
 
-                Named<ComboBox>(options, "comboBoxLayout").SelectedIndex = (int) ImageLayout.Stretch;
+                SampleHost.Named<ComboBox>(options, "comboBoxLayout").SelectedIndex = (int) ImageLayout.Stretch;
                 Assert.Equal(ImageLayout.Stretch, listView.BackgroundImageLayout);
                 using (Bitmap bitmap = Paint(listView))
                     Assert.Equal(Color.FromArgb(224, 224, 224).ToArgb(), bitmap.GetPixel(listView.Width - 20, listView.Height - 20).ToArgb());
@@ -116,7 +92,7 @@ namespace ComponentOwl.Samples.Tests {
         public void ThreeStateCheckBoxesCycleAsTheOptionsSay() {
             var sample = new CheckBoxesSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample)) {
+            using (SampleHost.Show(sample)) {
                 Control options = sample.OptionsControl;
                 BetterListViewItem fred = listView.Items[0], radio = listView.Items[5];
                 Assert.Equal(BetterListViewView.List, listView.View);
@@ -144,9 +120,9 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Equal(CheckState.Checked, radio.CheckState);
 
                 // Two-state check boxes, shown on every item, in Details view; Space toggles the focused item.
-                Named<CheckBox>(options, "checkBoxThreeState").Checked = false;
-                Named<CheckBox>(options, "checkBoxHide").Checked = false;
-                Named<ComboBox>(options, "comboBoxView").SelectedIndex = (int) BetterListViewView.Details;
+                SampleHost.Named<CheckBox>(options, "checkBoxThreeState").Checked = false;
+                SampleHost.Named<CheckBox>(options, "checkBoxHide").Checked = false;
+                SampleHost.Named<ComboBox>(options, "comboBoxView").SelectedIndex = (int) BetterListViewView.Details;
                 Assert.Equal(BetterListViewCheckBoxes.TwoState, listView.CheckBoxes);
                 Assert.Equal(BetterListViewView.Details, listView.View);
                 BetterListViewItem rss = listView.Items[3], watchmen = listView.Items[2];
@@ -166,7 +142,7 @@ namespace ComponentOwl.Samples.Tests {
         public void CircularSelectionWrapsTheArrowKeysAndSkipsTheNote() {
             var sample = new CircularSelectionSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 500, 400)) {
+            using (SampleHost.Show(sample, 500, 400)) {
                 BetterListViewItem note = listView.Items[0];
                 BetterListViewItem first = listView.Groups[0].Items[0], last = listView.Groups[1].Items[3];
                 var selections = new List<string>();
@@ -205,7 +181,7 @@ namespace ComponentOwl.Samples.Tests {
         public void ContentAlignmentPaintsTextWhereItIsAligned() {
             var sample = new ContentAlignmentSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 560, 400)) {
+            using (SampleHost.Show(sample, 560, 400)) {
                 BetterListViewGroup textGroup = listView.Groups[1];
                 BetterListViewItem topLeft = textGroup.Items[0], middleCenter = textGroup.Items[1], bottomRight = textGroup.Items[2];
                 using (Bitmap bitmap = Paint(listView)) {
@@ -228,7 +204,7 @@ namespace ComponentOwl.Samples.Tests {
                 // What is painted is what a click hits.
                 ClickItem(listView, middleCenter);
                 Assert.Equal(new[] { middleCenter }, listView.SelectedItems);
-                Assert.Equal(bottomRight, listView.GetItemAt(Middle(bottomRight.Bounds.BoundsOuter)));
+                Assert.Equal(bottomRight, listView.GetItemAt(UserInput.Middle(bottomRight.Bounds.BoundsOuter)));
             }
         }
 
@@ -236,7 +212,7 @@ namespace ComponentOwl.Samples.Tests {
         public void CustomItemHeightGivesEachRowItsHeight() {
             var sample = new CustomHeightSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 400, 700)) {
+            using (SampleHost.Show(sample, 400, 700)) {
                 Assert.Equal(11, listView.SelectedItems.Count);
                 for (int i = 1; i < listView.Items.Count; i++) {
                     Assert.Equal(listView.Items[i].CustomHeight, listView.Items[i].Bounds.BoundsOuter.Height);
@@ -257,7 +233,7 @@ namespace ComponentOwl.Samples.Tests {
         public void EmptyTextIsPaintedInItsColourWhileTheListIsEmpty() {
             var sample = new EmptyTextSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample)) {
+            using (SampleHost.Show(sample)) {
                 UserInput.Click(listView, new Point(listView.Width / 2, listView.Height / 2));
                 UserInput.Key(listView, Keys.Down);
                 Assert.Empty(listView.SelectedItems);
@@ -282,7 +258,7 @@ namespace ComponentOwl.Samples.Tests {
             try {
                 var sample = new FileExplorerSampleControl();
                 var files = (BetterListView.BetterListView) sample.Component;
-                using (Form form = ShowSample(sample, 760, 520)) {
+                using (Form form = SampleHost.Show(sample, 760, 520)) {
                     BetterListView.BetterListView folders = GalleryTests.Find<BetterListView.BetterListView>(sample.ContentControl).Single(listView => listView != files);
                     form.Activate();
 
@@ -309,15 +285,15 @@ namespace ComponentOwl.Samples.Tests {
                     Assert.Equal(new[] { "inner" }, Texts(current.ChildItems[0].ChildItems));
 
                     // A double click on a folder in the file list opens it there and in the tree.
-                    UserInput.DoubleClick(files, Middle(files.Items.Single(item => item.Text == "alpha").Bounds.SubItemBounds[0].BoundsText));
+                    UserInput.DoubleClick(files, UserInput.Middle(files.Items.Single(item => item.Text == "alpha").Bounds.SubItemBounds[0].BoundsText));
                     Assert.Equal(new[] { "inner" }, Texts(files.Items));
                     Assert.Equal("alpha", folders.SelectedItems.Single().Text);
                     Assert.True(folders.SelectedItems[0].IsExpanded);
 
                     // The view buttons switch the file list between Details and List.
-                    UserInput.Click(Named<RadioButton>(sample.ContentControl, "radioButtonViewList"), new Point(5, 5));
+                    UserInput.Click(SampleHost.Named<RadioButton>(sample.ContentControl, "radioButtonViewList"), new Point(5, 5));
                     Assert.Equal(BetterListViewView.List, files.View);
-                    UserInput.Click(Named<RadioButton>(sample.ContentControl, "radioButtonViewDetails"), new Point(5, 5));
+                    UserInput.Click(SampleHost.Named<RadioButton>(sample.ContentControl, "radioButtonViewDetails"), new Point(5, 5));
                     Assert.Equal(BetterListViewView.Details, files.View);
                 }
             }
@@ -330,7 +306,7 @@ namespace ComponentOwl.Samples.Tests {
         public void GroupsCollapseSelectAndFollowTheOptions() {
             var sample = new GroupsSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 500, 500)) {
+            using (SampleHost.Show(sample, 500, 500)) {
                 Control options = sample.OptionsControl;
                 BetterListViewGroup pictures = listView.Groups[0], soldOut = listView.Groups[1], other = listView.Groups[2];
                 BetterListViewItem ungrouped = listView.Items[6];
@@ -339,10 +315,10 @@ namespace ComponentOwl.Samples.Tests {
                 int ungroupedTop = ungrouped.Bounds.BoundsOuter.Top;
 
                 // A click on a header selects the group's items; its button collapses the group.
-                UserInput.Click(listView, Middle(listView.GetBounds(pictures).BoundsText));
+                UserInput.Click(listView, UserInput.Middle(listView.GetBounds(pictures).BoundsText));
                 Assert.Equal(Texts(pictures.Items), Texts(listView.SelectedItems));
                 Assert.Same(pictures, listView.FocusedGroup);
-                UserInput.Click(listView, Middle(listView.GetBounds(soldOut).BoundsExpandButton));
+                UserInput.Click(listView, UserInput.Middle(listView.GetBounds(soldOut).BoundsExpandButton));
                 Assert.False(soldOut.IsExpanded);
                 Assert.Null(soldOut.Items[0].Bounds);
                 // The focused header collapses and expands with the arrow keys.
@@ -351,26 +327,26 @@ namespace ComponentOwl.Samples.Tests {
                 UserInput.Key(listView, Keys.Right);
                 Assert.True(pictures.IsExpanded);
 
-                Named<CheckBox>(options, "checkBoxShowEmptyGroups").Checked = true;
-                Named<CheckBox>(options, "checkBoxShowDefaultGroupHeader").Checked = false;
-                Named<CheckBox>(options, "checkBoxShowExpandButtons").Checked = false;
-                Named<CheckBox>(options, "checkBoxGroupHeaderBehaviorMouseSelectable").Checked = false;
+                SampleHost.Named<CheckBox>(options, "checkBoxShowEmptyGroups").Checked = true;
+                SampleHost.Named<CheckBox>(options, "checkBoxShowDefaultGroupHeader").Checked = false;
+                SampleHost.Named<CheckBox>(options, "checkBoxShowExpandButtons").Checked = false;
+                SampleHost.Named<CheckBox>(options, "checkBoxGroupHeaderBehaviorMouseSelectable").Checked = false;
                 Assert.NotNull(listView.GetBounds(other));
                 Assert.True(ungrouped.Bounds.BoundsOuter.Top < ungroupedTop);
                 Assert.True(listView.GetBounds(pictures).BoundsExpandButton.IsEmpty);
-                UserInput.Click(listView, Middle(ungrouped.Bounds.SubItemBounds[0].BoundsText));
-                UserInput.Click(listView, Middle(listView.GetBounds(pictures).BoundsText));
+                UserInput.Click(listView, UserInput.Middle(ungrouped.Bounds.SubItemBounds[0].BoundsText));
+                UserInput.Click(listView, UserInput.Middle(listView.GetBounds(pictures).BoundsText));
                 Assert.Equal(new[] { ungrouped }, listView.SelectedItems);
 
                 // The custom layout takes the view from the combo box; the sample's thumbnail settings stay.
-                UserInput.Click(Named<RadioButton>(options, "radioButtonGroupLayoutCustom"), new Point(5, 5));
-                Named<ComboBox>(options, "comboBoxView").SelectedIndex = (int) BetterListViewView.Thumbnails;
+                UserInput.Click(SampleHost.Named<RadioButton>(options, "radioButtonGroupLayoutCustom"), new Point(5, 5));
+                SampleHost.Named<ComboBox>(options, "comboBoxView").SelectedIndex = (int) BetterListViewView.Thumbnails;
                 Assert.Equal(BetterListViewView.Thumbnails, listView.View);
                 Assert.Equal(ImageBorderType.None, listView.LayoutItemsCurrent.ImageBorderType);
                 Rectangle first = pictures.Items[0].Bounds.BoundsOuter, second = pictures.Items[1].Bounds.BoundsOuter;
                 Assert.Equal(first.Top, second.Top);
                 Assert.True(second.Left > first.Right);
-                UserInput.Click(Named<CheckBox>(options, "checkBoxShowGroups"), new Point(5, 5));
+                UserInput.Click(SampleHost.Named<CheckBox>(options, "checkBoxShowGroups"), new Point(5, 5));
                 Assert.False(listView.ShowGroups);
                 Assert.Null(listView.GetBounds(pictures));
             }
@@ -380,9 +356,9 @@ namespace ComponentOwl.Samples.Tests {
         public void InvisibleItemsHideWhenClickedAndComeBack() {
             var sample = new InvisibleItemsSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 512, 600)) {
+            using (SampleHost.Show(sample, 512, 600)) {
                 BetterListViewItem visibleOne = listView.Groups[0].Items[1], drawnOne = listView.Groups[1].Items[2];
-                Point where = Middle(visibleOne.Bounds.BoundsOuter);
+                Point where = UserInput.Middle(visibleOne.Bounds.BoundsOuter);
                 var activated = new List<BetterListViewItem>();
                 listView.ItemActivate += (sender, e) => activated.Add(e.Item);
 
@@ -414,14 +390,14 @@ namespace ComponentOwl.Samples.Tests {
         public void ItemFormattingShowsFormattedTextsThatFollowExpansionAndTheOption() {
             var sample = new ItemFormatSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 512, 300)) {
+            using (SampleHost.Show(sample, 512, 300)) {
                 BetterListViewItem racquet = listView.Items[1];
                 Assert.Equal("Acme Tennis Racquet (double-click to expand)", racquet.SubItems[0].DisplayText);
                 Assert.Equal("7 pcs", racquet.SubItems[1].DisplayText);
                 Assert.Equal("Acme Tennis Racquet", racquet.Text);
 
                 // A double click on the bundle expands it (the sample's handler) and drops the hint.
-                UserInput.DoubleClick(listView, Middle(racquet.Bounds.SubItemBounds[0].BoundsText));
+                UserInput.DoubleClick(listView, UserInput.Middle(racquet.Bounds.SubItemBounds[0].BoundsText));
                 Assert.True(racquet.IsExpanded);
                 Assert.Equal("Acme Tennis Racquet", racquet.SubItems[0].DisplayText);
                 Assert.Equal("6 pcs", racquet.ChildItems[1].SubItems[1].DisplayText);
@@ -442,7 +418,7 @@ namespace ComponentOwl.Samples.Tests {
         public void ItemHierarchyExpandsByButtonAndKeyboardAndFollowsTheIndentOptions() {
             var sample = new ItemHierarchySampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 500, 400)) {
+            using (SampleHost.Show(sample, 500, 400)) {
                 Control options = sample.OptionsControl;
                 BetterListViewItem documents = listView.Items[0], bob = documents.ChildItems[1], notes = listView.Items[1];
                 var events = new List<string>();
@@ -474,9 +450,9 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Equal(new[] { "expand Bob's Documents", "collapse Notes", "collapse Bob's Documents", "expand Bob's Documents" }, events);
 
                 // Without expand buttons and with a custom indent, each level is indented by the track bar's value.
-                Named<CheckBox>(options, "checkBoxExpandButtons").Checked = false;
-                Named<CheckBox>(options, "checkBoxCustomIndent").Checked = true;
-                Named<TrackBar>(options, "trackBarIndent").Value = 40;
+                SampleHost.Named<CheckBox>(options, "checkBoxExpandButtons").Checked = false;
+                SampleHost.Named<CheckBox>(options, "checkBoxCustomIndent").Checked = true;
+                SampleHost.Named<TrackBar>(options, "trackBarIndent").Value = 40;
                 Assert.False(listView.ShowItemExpandButtons);
                 Assert.Equal(40, listView.Indent);
                 Assert.True(documents.Bounds.BoundsExpandButton.IsEmpty);
@@ -489,7 +465,7 @@ namespace ComponentOwl.Samples.Tests {
         public void PerformanceListMovesByPagesThroughTenThousandItems() {
             var sample = new PerformanceSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 400, 296)) {
+            using (SampleHost.Show(sample, 400, 296)) {
                 Assert.Equal(10000, listView.Items.Count);
                 ClickItem(listView, listView.Items[0]);
                 var watch = System.Diagnostics.Stopwatch.StartNew();
@@ -521,7 +497,7 @@ namespace ComponentOwl.Samples.Tests {
         public void RadioButtonsAnswerEachQuestionOnce() {
             var sample = new RadioButtonsSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample)) {
+            using (SampleHost.Show(sample)) {
                 BetterListViewItem children = listView.Items[0], pets = listView.Items[2];
                 ClickCheckBox(listView, children.ChildItems[1]);
                 ClickCheckBox(listView, children.ChildItems[2]);
@@ -545,9 +521,9 @@ namespace ComponentOwl.Samples.Tests {
         public void SubItemCheckBoxesToggleWhenEnabled() {
             var sample = new SubItemCheckBoxesSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 528, 128)) {
+            using (SampleHost.Show(sample, 528, 128)) {
                 BetterListViewItem boxes = listView.Items[0], radios = listView.Items[1];
-                Action<BetterListViewItem, int> click = (item, index) => UserInput.Click(listView, Middle(item.Bounds.SubItemBounds[index].BoundsCheckBox));
+                Action<BetterListViewItem, int> click = (item, index) => UserInput.Click(listView, UserInput.Middle(item.Bounds.SubItemBounds[index].BoundsCheckBox));
                 click(boxes, 1);
                 click(boxes, 2);
                 click(radios, 1);
@@ -558,7 +534,7 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Equal(new[] { true, true, false }, new[] { radios.SubItems[1].Checked, radios.SubItems[2].Checked, radios.SubItems[3].Checked });
                 click(boxes, 1);
                 Assert.False(boxes.SubItems[1].Checked);
-                Assert.Equal(boxes.SubItems[3], listView.GetSubItemAt(Middle(boxes.Bounds.SubItemBounds[3].BoundsText)));
+                Assert.Equal(boxes.SubItems[3], listView.GetSubItemAt(UserInput.Middle(boxes.Bounds.SubItemBounds[3].BoundsText)));
                 Assert.True(boxes.Bounds.SubItemBounds[3].BoundsCheckBox.IsEmpty);
                 Assert.Empty(listView.CheckedItems);
             }
@@ -568,7 +544,7 @@ namespace ComponentOwl.Samples.Tests {
         public void TextFormattingShowsMoreLinesWithTheOptions() {
             var sample = new TextSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 640, 512)) {
+            using (SampleHost.Show(sample, 640, 512)) {
                 Control options = sample.OptionsControl;
                 BetterListViewItem none = listView.Groups[1].Items[0], layout = listView.Groups[1].Items[1];
                 int oneLine = none.Bounds.BoundsOuter.Height;
@@ -576,8 +552,8 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Equal(BetterListViewTextWrapping.None, none.SubItems[1].TextWrapping);
                 Assert.Equal(BetterListViewTextWrapping.Layout, layout.SubItems[1].TextWrapping);
 
-                Named<CheckBox>(options, "checkBoxMultiLineItems").Checked = true;
-                Named<CheckBox>(options, "checkBoxMultiLineColumns").Checked = false;
+                SampleHost.Named<CheckBox>(options, "checkBoxMultiLineItems").Checked = true;
+                SampleHost.Named<CheckBox>(options, "checkBoxMultiLineColumns").Checked = false;
                 Assert.Equal(2, listView.LayoutItemsCurrent.MaximumTextLines);
                 Assert.Equal(1, listView.LayoutColumns.MaximumTextLines);
                 Assert.InRange(none.Bounds.BoundsOuter.Height, 2 * oneLine - 8, 2 * oneLine);
@@ -602,7 +578,7 @@ namespace ComponentOwl.Samples.Tests {
         public void ThumbnailsFollowTheSizeAndBorderOptions() {
             var sample = new ThumbnailsSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (ShowSample(sample, 640, 512)) {
+            using (SampleHost.Show(sample, 640, 512)) {
                 Control options = sample.OptionsControl;
                 BetterListViewItem first = listView.Items[0];
                 Assert.Equal(BetterListViewView.Thumbnails, listView.View);

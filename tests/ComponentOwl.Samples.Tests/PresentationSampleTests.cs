@@ -14,19 +14,8 @@ namespace ComponentOwl.Samples.Tests {
     /// The Tooltips, Context Menus, Owner Drawing and Accessibility samples, each shown in a form as the gallery shows it.
     /// </summary>
     public class PresentationSampleTests {
-        // The sample's content (else its list view) and its options panel, in a form on the screen.
         private static Form ShowSample(SampleControl sample) {
-            var form = new Form { ClientSize = new Size(sample.Width + 240, sample.Height), StartPosition = FormStartPosition.Manual, Location = new Point(0, 0) };
-            Control content = sample.ContentControl ?? sample.Component;
-            content.Bounds = new Rectangle(0, 0, sample.Width, sample.Height);
-            form.Controls.Add(content);
-            if (sample.OptionsControl != null) {
-                sample.OptionsControl.Location = new Point(sample.Width + 8, 0);
-                form.Controls.Add(sample.OptionsControl);
-            }
-            form.Show();
-            Application.DoEvents();
-            return form;
+            return SampleHost.Show(sample, sample.Width, sample.Height);
         }
 
         private static void WaitFor(Func<bool> condition) {
@@ -35,10 +24,6 @@ namespace ComponentOwl.Samples.Tests {
                 Application.DoEvents();
                 System.Threading.Thread.Sleep(10);
             }
-        }
-
-        private static Point Middle(Rectangle rectangle) {
-            return new Point(rectangle.Left + rectangle.Width / 2, rectangle.Top + rectangle.Height / 2);
         }
 
         // The text of the tooltip that hovering the point brings up.
@@ -57,14 +42,14 @@ namespace ComponentOwl.Samples.Tests {
                 string drawn = null;
                 listView.DrawToolTip += (sender, e) => drawn = e.ToolTipText;
 
-                Assert.Equal("column header image", Hover(listView, Middle(listView.GetBounds(listView.Columns[0]).BoundsImage)));
-                Assert.Equal("group text", Hover(listView, Middle(listView.GetBounds(listView.Groups[0]).BoundsText)));
-                Assert.Equal("item expand button", Hover(listView, Middle(item.Bounds.BoundsExpandButton)));
-                Assert.Equal("child item check box", Hover(listView, Middle(child.Bounds.BoundsCheckBox)));
-                Assert.Equal("child item text", Hover(listView, Middle(child.Bounds.SubItemBounds[0].BoundsText) - new Size(child.Bounds.SubItemBounds[0].BoundsText.Width / 3, 0)));
-                Assert.Equal("sub-item image", Hover(listView, Middle(item.Bounds.SubItemBounds[1].BoundsImage)));
+                Assert.Equal("column header image", Hover(listView, UserInput.Middle(listView.GetBounds(listView.Columns[0]).BoundsImage)));
+                Assert.Equal("group text", Hover(listView, UserInput.Middle(listView.GetBounds(listView.Groups[0]).BoundsText)));
+                Assert.Equal("item expand button", Hover(listView, UserInput.Middle(item.Bounds.BoundsExpandButton)));
+                Assert.Equal("child item check box", Hover(listView, UserInput.Middle(child.Bounds.BoundsCheckBox)));
+                Assert.Equal("child item text", Hover(listView, UserInput.Middle(child.Bounds.SubItemBounds[0].BoundsText) - new Size(child.Bounds.SubItemBounds[0].BoundsText.Width / 3, 0)));
+                Assert.Equal("sub-item image", Hover(listView, UserInput.Middle(item.Bounds.SubItemBounds[1].BoundsImage)));
                 Assert.Equal("ToolTip on custom location", Hover(listView, customItem.Bounds.BoundsInner.Location + new Size(8, 8)));
-                Assert.Equal("Owner-drawn ToolTip text.", Hover(listView, Middle(customItem.Bounds.SubItemBounds[1].BoundsInner)));
+                Assert.Equal("Owner-drawn ToolTip text.", Hover(listView, UserInput.Middle(customItem.Bounds.SubItemBounds[1].BoundsInner)));
                 WaitFor(() => drawn != null);
                 Assert.Equal("Owner-drawn ToolTip text.", drawn);
                 Assert.Equal("Customized ToolTip on client area." + Environment.NewLine + "Such customized ToolTips can be used anywhere else.", Hover(listView, new Point(20, listView.ClientSize.Height - 20)));
@@ -78,7 +63,7 @@ namespace ComponentOwl.Samples.Tests {
             using (ShowSample(sample)) {
                 BetterListViewItem item = listView.Items[0];
                 ContextMenuStrip[] strips = { listView.ContextMenuStripColumns, listView.ContextMenuStripGroups, listView.ContextMenuStripItems, listView.ContextMenuStrip };
-                Point[] parts = { new Point(20, 8), Middle(listView.GetBounds(listView.Groups[0]).BoundsText), Middle(item.Bounds.BoundsOuter), new Point(20, listView.ClientSize.Height - 20) };
+                Point[] parts = { new Point(20, 8), UserInput.Middle(listView.GetBounds(listView.Groups[0]).BoundsText), UserInput.Middle(item.Bounds.BoundsOuter), new Point(20, listView.ClientSize.Height - 20) };
                 for (int part = 0; part < parts.Length; part++) {
                     UserInput.Click(listView, parts[part], MouseButtons.Right);
                     Assert.Equal(strips.Select(strip => strip == strips[part]), strips.Select(strip => strip.Visible));
@@ -89,7 +74,7 @@ namespace ComponentOwl.Samples.Tests {
                 Rectangle selection = item.Bounds.BoundsSelection;
                 var placements = new Dictionary<string, Point> {
                     { "Top left", listView.GetBounds(listView.Groups[0]).BoundsOuter.Location },
-                    { "Windows Explorer-like", Middle(selection) },
+                    { "Windows Explorer-like", UserInput.Middle(selection) },
                     { "Default", new Point(selection.Left, selection.Bottom) }
                 };
                 List<RadioButton> options = GalleryTests.Find<RadioButton>(sample.OptionsControl).ToList();

@@ -11,6 +11,10 @@ namespace ComponentOwl.Samples.Tests {
             typeof(Control).GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(control, new[] { eventArgs });
         }
 
+        public static Point Middle(Rectangle rectangle) {
+            return new Point(rectangle.Left + rectangle.Width / 2, rectangle.Top + rectangle.Height / 2);
+        }
+
         public static void Click(Control control, Point location, MouseButtons button = MouseButtons.Left) {
             var args = new MouseEventArgs(button, 1, location.X, location.Y, 0);
             Raise(control, "OnMouseDown", args);
