@@ -303,8 +303,8 @@ namespace ComponentOwl.BetterListView {
             return TargetAt(location, false) ?? new DropTarget();
         }
 
-        // The item (or group header) under the point and the part of it. Rows (Details, List): by
-        // height, else by width; onto: the middle half is the item itself.
+        // The item (or group header) under the point and the part of it. Rows (Details: the whole
+        // width; List) by height, else by width; onto: the middle half is the item itself.
         private DropTarget TargetAt(Point location, bool onto) {
             foreach (BetterListViewGroup group in this.layoutGroups) {
                 if (this.groupBounds[group].BoundsOuter.Contains(location)) return new DropTarget { Group = group, Part = BetterListViewDropPart.Item };
@@ -312,7 +312,7 @@ namespace ComponentOwl.BetterListView {
             bool rows = View == BetterListViewView.Details || View == BetterListViewView.List;
             foreach (BetterListViewItem item in this.layoutItems) {
                 Rectangle slot = this.itemBounds[item].BoundsSpacing;
-                if (rows ? location.Y < slot.Top || location.Y >= slot.Bottom : !slot.Contains(location)) continue;
+                if (View == BetterListViewView.Details ? location.Y < slot.Top || location.Y >= slot.Bottom : !slot.Contains(location)) continue;
                 double position = rows ? (location.Y - slot.Top) / (double)Math.Max(1, slot.Height) : (location.X - slot.Left) / (double)Math.Max(1, slot.Width);
                 BetterListViewDropPart part = position < 0.5 ? BetterListViewDropPart.BeforeItem : BetterListViewDropPart.AfterItem;
                 if (onto && position >= 0.25 && position < 0.75) part = BetterListViewDropPart.Item;

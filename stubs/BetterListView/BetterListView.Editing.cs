@@ -18,7 +18,7 @@ namespace ComponentOwl.BetterListView {
         private IBetterListViewEmbeddedControl editor;
         private BetterListViewSubItem editedSubItem;
         private Point editorOffset;                         // editor location less its cell's
-        private VScrollBar editorScrollBar;                 // the scroll bar the editor follows
+        private ScrollBar editorScrollBar;                  // the scroll bar the editor follows
         private int focusedColumn;                          // the cell of the focused item that F2 edits: the last one clicked
         private BetterListViewSubItem clickEditSubItem;     // mouse down on a cell that the click may edit
         private Point clickEditLocation;

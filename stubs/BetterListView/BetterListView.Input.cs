@@ -241,7 +241,8 @@ namespace ComponentOwl.BetterListView {
             public Rectangle Bounds;
         }
 
-        // The items (and, with headers, the focusable group headers) in display order.
+        // The items (and, with headers, the focusable group headers) in display order (List view:
+        // column by column).
         private List<Target> GetTargets(bool headers) {
             EnsureLayout();
             List<Target> targets = new List<Target>();
@@ -253,6 +254,7 @@ namespace ComponentOwl.BetterListView {
                 BetterListViewItem selectionItem = SelectionItem(item);
                 if (selectionItem.Selectable && added.Add(selectionItem)) targets.Add(new Target { Item = selectionItem, Bounds = this.itemBounds[item].BoundsOuter });
             }
+            if (View == BetterListViewView.List) return targets.OrderBy(target => target.Bounds.Left).ThenBy(target => target.Bounds.Top).ToList();
             return targets.OrderBy(target => target.Bounds.Top).ThenBy(target => target.Bounds.Left).ToList();
         }
 
@@ -265,8 +267,8 @@ namespace ComponentOwl.BetterListView {
             return targets.FindIndex(target => group != null ? ReferenceEquals(target.Group, group) : item != null && ReferenceEquals(target.Item, item));
         }
 
-        // Up/Down: the nearest element in the row above or below; with CircularSelection the last
-        // item wraps to the first and back.
+        // Up/Down: the nearest element in the row above or below (List view: the previous or next
+        // one); with CircularSelection the last item wraps to the first and back.
         private void MoveVertically(bool down, bool shift, bool control) {
             List<Target> targets = GetTargets(true);
             if (targets.Count == 0) return;
@@ -275,7 +277,7 @@ namespace ComponentOwl.BetterListView {
             if (index < 0) {
                 next = targets.FirstOrDefault(target => target.Item != null);
             }
-            else if (targets[index].Group != null) {
+            else if (targets[index].Group != null || View == BetterListViewView.List) {
                 int step = index + (down ? 1 : -1);
                 if (step >= 0 && step < targets.Count) next = targets[step];
             }
@@ -319,7 +321,8 @@ namespace ComponentOwl.BetterListView {
         }
 
         // Left/Right: collapse/expand the focused group or item (Details view: to its parent or first
-        // child when there is nothing to collapse or expand); in the icon views, the previous/next item.
+        // child when there is nothing to collapse or expand); in List view, the nearest item in the
+        // column to the left or right; in the icon views, the previous/next item.
         private void MoveHorizontally(bool right, bool shift, bool control) {
             BetterListViewGroup group = FocusedGroup;
             if (group != null) {
@@ -327,8 +330,8 @@ namespace ComponentOwl.BetterListView {
                 return;
             }
             BetterListViewItem item = FocusedItem;
-            if (View == BetterListViewView.Details || View == BetterListViewView.List) {
-                if (item == null || View != BetterListViewView.Details) return;
+            if (View == BetterListViewView.Details) {
+                if (item == null) return;
                 bool hasChildren = item.ChildItems.Count != 0;
                 if (right) {
                     if (hasChildren && !item.IsExpanded) item.IsExpanded = true;
@@ -342,6 +345,14 @@ namespace ComponentOwl.BetterListView {
             }
             List<Target> targets = GetTargets(false);
             int current = IndexOfFocus(targets);
+            if (View == BetterListViewView.List && current >= 0) {
+                Rectangle bounds = targets[current].Bounds;
+                List<Target> column = targets.Where(target => right ? target.Bounds.Left > bounds.Left : target.Bounds.Left < bounds.Left).ToList();
+                if (column.Count == 0) return;
+                int columnLeft = right ? column.Min(target => target.Bounds.Left) : column.Max(target => target.Bounds.Left);
+                MoveTo(column.Where(target => target.Bounds.Left == columnLeft).OrderBy(target => Math.Abs(target.Bounds.Top - bounds.Top)).First(), shift, control);
+                return;
+            }
             int index = current < 0 ? 0 : current + (right ? 1 : -1);
             if (index >= 0 && index < targets.Count) MoveTo(targets[index], shift, control);
         }
@@ -381,6 +392,11 @@ namespace ComponentOwl.BetterListView {
 
         // Scrolls so that the rectangle (client coordinates) is within the item area.
         private void EnsureVisible(Rectangle bounds) {
+            if (ScrollsHorizontally) {
+                if (bounds.Left < this.itemsRectangle.Left) SetScrollOffset(this.scrollOffset - (this.itemsRectangle.Left - bounds.Left));
+                else if (bounds.Right > this.itemsRectangle.Right) SetScrollOffset(this.scrollOffset + Math.Min(bounds.Right - this.itemsRectangle.Right, bounds.Left - this.itemsRectangle.Left));
+                return;
+            }
             if (bounds.Top < this.itemsRectangle.Top) SetScrollOffset(this.scrollOffset - (this.itemsRectangle.Top - bounds.Top));
             else if (bounds.Bottom > this.itemsRectangle.Bottom) SetScrollOffset(this.scrollOffset + Math.Min(bounds.Bottom - this.itemsRectangle.Bottom, bounds.Top - this.itemsRectangle.Top));
         }

@@ -1,9 +1,11 @@
 // Part of the stand-in for the list view library that the samples call: update batching, the
-// layout of every view (column headers, group headers, items), the vertical scroll bar, and hit
+// layout of every view (column headers, group headers, items), the scroll bar (horizontal in List
+// view, else vertical), and hit
 // testing on the same layout that is painted.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Linq;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 
@@ -26,11 +28,11 @@ namespace ComponentOwl.BetterListView {
         private bool optimizedInvalidation = true;
         private readonly BetterListViewInvalidationInfo invalidationInfo = new BetterListViewInvalidationInfo();
 
-        private VScrollBar scrollBar;
+        private ScrollBar scrollBar;
         private bool scrollBarShown;
         private bool scrollBarUpdating;
         private int scrollOffset;
-        private int contentHeight;
+        private int contentLength;     // along the scroll bar
         private Rectangle innerRectangle;
         private Rectangle itemsRectangle;
         private int headerHeight;
@@ -213,14 +215,22 @@ namespace ComponentOwl.BetterListView {
             if (this.layoutDirty) PerformListLayout();
         }
 
+        // List view scrolls its columns horizontally, the other views their rows vertically.
+        private bool ScrollsHorizontally {
+            get { return View == BetterListViewView.List; }
+        }
+
+        // The length of the item area along the scroll bar.
+        private int ViewLength {
+            get { return ScrollsHorizontally ? this.itemsRectangle.Width : this.itemsRectangle.Height; }
+        }
+
         private void SetScrollOffset(int value) {
-            int maximum = Math.Max(0, this.contentHeight - this.itemsRectangle.Height);
+            int maximum = Math.Max(0, this.contentLength - ViewLength);
             value = Math.Max(0, Math.Min(value, maximum));
             if (value == this.scrollOffset) return;
-            int delta = this.scrollOffset - value;
+            OffsetLayout(this.scrollOffset - value);
             this.scrollOffset = value;
-            foreach (BetterListViewGroupBounds bounds in this.groupBounds.Values) bounds.Offset(0, delta);
-            foreach (BetterListViewItemBounds bounds in this.itemBounds.Values) bounds.Offset(0, delta);
             if (this.scrollBar != null && this.scrollBar.Value != value) this.scrollBar.Value = value;
             Invalidate();
         }
@@ -229,10 +239,22 @@ namespace ComponentOwl.BetterListView {
             if (!this.scrollBarUpdating) SetScrollOffset(this.scrollBar.Value);
         }
 
+        // Moves the groups and items along the scroll bar.
+        private void OffsetLayout(int delta) {
+            int dx = ScrollsHorizontally ? delta : 0;
+            foreach (BetterListViewGroupBounds bounds in this.groupBounds.Values) bounds.Offset(dx, delta - dx);
+            foreach (BetterListViewItemBounds bounds in this.itemBounds.Values) bounds.Offset(dx, delta - dx);
+        }
+
         private void UpdateScrollBar() {
+            if (this.scrollBar != null && this.scrollBar is HScrollBar != ScrollsHorizontally) {
+                Controls.Remove(this.scrollBar);
+                this.scrollBar.Dispose();
+                this.scrollBar = null;
+            }
             if (this.scrollBar == null) {
                 if (!this.scrollBarShown) return;
-                this.scrollBar = new VScrollBar();
+                this.scrollBar = ScrollsHorizontally ? (ScrollBar)new HScrollBar() : new VScrollBar();
                 this.scrollBar.TabStop = false;
                 this.scrollBar.ValueChanged += ScrollBarValueChanged;
                 Controls.Add(this.scrollBar);
@@ -240,12 +262,15 @@ namespace ComponentOwl.BetterListView {
             this.scrollBarUpdating = true;
             Rectangle client = ClientRectangle;
             int width = SystemInformation.VerticalScrollBarWidth;
-            this.scrollBar.Bounds = new Rectangle(client.Right - BorderSize - width, client.Top + BorderSize, width, Math.Max(0, client.Height - 2 * BorderSize));
+            int height = SystemInformation.HorizontalScrollBarHeight;
+            this.scrollBar.Bounds = ScrollsHorizontally
+                ? new Rectangle(client.Left + BorderSize, client.Bottom - BorderSize - height, Math.Max(0, client.Width - 2 * BorderSize), height)
+                : new Rectangle(client.Right - BorderSize - width, client.Top + BorderSize, width, Math.Max(0, client.Height - 2 * BorderSize));
             if (this.scrollBarShown) {
                 this.scrollBar.Value = 0;
                 this.scrollBar.Minimum = 0;
-                this.scrollBar.Maximum = Math.Max(0, this.contentHeight - 1);
-                this.scrollBar.LargeChange = Math.Max(1, this.itemsRectangle.Height);
+                this.scrollBar.Maximum = Math.Max(0, this.contentLength - 1);
+                this.scrollBar.LargeChange = Math.Max(1, ViewLength);
                 this.scrollBar.SmallChange = Math.Max(1, Font.Height + 4);
                 this.scrollBar.Value = this.scrollOffset;
             }
@@ -261,18 +286,16 @@ namespace ComponentOwl.BetterListView {
             for (int pass = 0; pass < 2; pass++) {
                 this.scrollBarShown = pass == 1;
                 Rectangle inner = bordered;
-                if (this.scrollBarShown) inner.Width = Math.Max(0, inner.Width - SystemInformation.VerticalScrollBarWidth);
+                if (this.scrollBarShown && ScrollsHorizontally) inner.Height = Math.Max(0, inner.Height - SystemInformation.HorizontalScrollBarHeight);
+                else if (this.scrollBarShown) inner.Width = Math.Max(0, inner.Width - SystemInformation.VerticalScrollBarWidth);
                 BuildLayout(inner);
-                if (this.contentHeight <= this.itemsRectangle.Height) break;
+                if (this.contentLength <= ViewLength) break;
             }
-            if (this.scrollBarShown && this.contentHeight <= this.itemsRectangle.Height) this.scrollBarShown = false;
+            if (this.scrollBarShown && this.contentLength <= ViewLength) this.scrollBarShown = false;
             // Keep the scroll position within the new content, then move everything by it.
-            this.scrollOffset = Math.Max(0, Math.Min(this.scrollOffset, this.contentHeight - this.itemsRectangle.Height));
+            this.scrollOffset = Math.Max(0, Math.Min(this.scrollOffset, this.contentLength - ViewLength));
             if (!this.scrollBarShown) this.scrollOffset = 0;
-            if (this.scrollOffset != 0) {
-                foreach (BetterListViewGroupBounds bounds in this.groupBounds.Values) bounds.Offset(0, -this.scrollOffset);
-                foreach (BetterListViewItemBounds bounds in this.itemBounds.Values) bounds.Offset(0, -this.scrollOffset);
-            }
+            if (this.scrollOffset != 0) OffsetLayout(-this.scrollOffset);
             UpdateScrollBar();
         }
 
@@ -371,18 +394,36 @@ namespace ComponentOwl.BetterListView {
             }
             context.Finish(this.itemsRectangle.Width);
 
+            int sectionLeft = this.itemsRectangle.Left;
             int y = this.itemsRectangle.Top;
             foreach (Section section in sections) {
-                if (section.ShowHeader) y = LayoutGroup(section.Group, y);
-                if (section.Group != null && !section.Group.IsExpanded) continue;
+                bool expanded = section.Group == null || section.Group.IsExpanded;
+                if (view == BetterListViewView.List) {
+                    // The sections side by side, each a header over its own columns of items. The
+                    // header is laid out first at no width, for its height and where its text
+                    // starts, then again at the width of its columns (at least its text's).
+                    int itemsTop = y;
+                    int right = sectionLeft;
+                    if (section.ShowHeader) {
+                        itemsTop = LayoutGroup(section.Group, sectionLeft, y, 0);
+                        Padding padding = LayoutGroupsCurrent.TextPadding + LayoutGroupsCurrent.ElementInnerPadding;
+                        right = this.groupBounds[section.Group].BoundsText.Left + MeasureWidth(section.Group.Header, section.Group.Font) + padding.Right;
+                    }
+                    if (expanded) right = Math.Max(right, LayoutGrid(context, section, sectionLeft, itemsTop));
+                    if (section.ShowHeader) LayoutGroup(section.Group, sectionLeft, y, right - sectionLeft);
+                    sectionLeft = right;
+                    continue;
+                }
+                if (section.ShowHeader) y = LayoutGroup(section.Group, sectionLeft, y, this.itemsRectangle.Width);
+                if (!expanded) continue;
                 if (context.IsRows) {
                     foreach (BetterListViewItem item in section.Items) y = LayoutRows(context, section.Group, item, 0, y);
                 }
                 else {
-                    y = LayoutGrid(context, section, y);
+                    y = LayoutGrid(context, section, sectionLeft, y);
                 }
             }
-            this.contentHeight = y - this.itemsRectangle.Top;
+            this.contentLength = view == BetterListViewView.List ? sectionLeft - this.itemsRectangle.Left : y - this.itemsRectangle.Top;
         }
 
         // Lines a column header may take: a MultiLine header as many as its text needs, others
@@ -391,7 +432,8 @@ namespace ComponentOwl.BetterListView {
             return (column.Style & BetterListViewColumnHeaderStyle.MultiLine) != 0 ? int.MaxValue : Math.Max(1, LayoutColumns.MaximumTextLines);
         }
 
-        private int LayoutGroup(BetterListViewGroup group, int top) {
+        // The group header at the given place and width; returns its bottom.
+        private int LayoutGroup(BetterListViewGroup group, int left, int top, int width) {
             BetterListViewLayoutGroups layout = LayoutGroupsCurrent;
             Font font = group.Font;
             Image image = group.Image;
@@ -406,7 +448,7 @@ namespace ComponentOwl.BetterListView {
             if (ShowGroupExpandButtons) contentHeight = Math.Max(contentHeight, ExpandButtonSlot);
             int height = Math.Max(contentHeight + innerPadding.Vertical, layout.MinimumSize.Height);
             BetterListViewGroupBounds bounds = new BetterListViewGroupBounds();
-            bounds.BoundsOuter = new Rectangle(this.itemsRectangle.Left, top, this.itemsRectangle.Width, height);
+            bounds.BoundsOuter = new Rectangle(left, top, width, height);
             Rectangle inner = Deflate(bounds.BoundsOuter, innerPadding);
             bounds.BoundsInner = inner;
             bounds.BoundsSelection = inner;
@@ -427,12 +469,12 @@ namespace ComponentOwl.BetterListView {
             if (group.HeaderAlignmentHorizontal == TextAlignmentHorizontal.Center) textLeft += (available - textWidth) / 2;
             else if (group.HeaderAlignmentHorizontal == TextAlignmentHorizontal.Right) textLeft += available - textWidth;
             bounds.BoundsText = new Rectangle(textLeft, middle - textHeight / 2, textWidth, textHeight);
-            this.layoutGroups.Add(group);
+            if (!this.groupBounds.ContainsKey(group)) this.layoutGroups.Add(group);
             this.groupBounds[group] = bounds;
             return top + height;
         }
 
-        // Details and List view: one row per item; in Details the expanded children follow their parent.
+        // Details view: one row per item, the expanded children following their parent.
         private int LayoutRows(LayoutContext context, BetterListViewGroup group, BetterListViewItem item, int level, int top) {
             BetterListViewItemBounds bounds = new BetterListViewItemBounds();
             int rowWidth = context.Columns.Count > 0 ? context.ColumnsWidth : this.itemsRectangle.Width;
@@ -505,7 +547,7 @@ namespace ComponentOwl.BetterListView {
             bounds.BoundsSelection = new Rectangle(selectionLeft, outer.Top, Math.Max(0, (context.FullRow ? outer.Right : selectionRight) - selectionLeft), outer.Height);
             AddItem(item, group, bounds);
             int y = bounds.BoundsSpacing.Bottom;
-            if (context.View == BetterListViewView.Details && item.IsExpanded) {
+            if (item.IsExpanded) {
                 foreach (BetterListViewItem child in item.ChildItems) {
                     if (child.Visible) y = LayoutRows(context, group, child, level + 1, y);
                 }
@@ -526,18 +568,27 @@ namespace ComponentOwl.BetterListView {
             return selection;
         }
 
-        // SmallIcon, LargeIcon, Tiles and Thumbnails: equal cells flowing left to right, row by row.
-        private int LayoutGrid(LayoutContext context, Section section, int top) {
+        // SmallIcon, LargeIcon, Tiles and Thumbnails: equal cells flowing left to right, row by row;
+        // List: cells flowing top to bottom, column by column, each column as wide as its widest
+        // item. Returns the bottom of the cells (in List view their right edge).
+        private int LayoutGrid(LayoutContext context, Section section, int left, int top) {
             Size outerPadding = context.Layout.ElementOuterPadding;
             Size slot = new Size(context.CellSize.Width + 2 * outerPadding.Width, context.CellSize.Height + 2 * outerPadding.Height);
+            bool list = context.View == BetterListViewView.List;
             int columns = Math.Max(1, this.itemsRectangle.Width / Math.Max(1, slot.Width));
+            int rows = Math.Max(1, (this.itemsRectangle.Bottom - top) / Math.Max(1, slot.Height));
+            int columnLeft = left;
             int y = top;
             for (int index = 0; index < section.Items.Count; index++) {
                 BetterListViewItem item = section.Items[index];
-                Rectangle spacing = new Rectangle(this.itemsRectangle.Left + (index % columns) * slot.Width, top + (index / columns) * slot.Height, slot.Width, slot.Height);
+                if (list && index % rows == 0) {
+                    if (index > 0) columnLeft += slot.Width;
+                    slot.Width = section.Items.Skip(index).Take(rows).Max(context.ListItemWidth) + 2 * outerPadding.Width;
+                }
+                Rectangle spacing = list ? new Rectangle(columnLeft, top + (index % rows) * slot.Height, slot.Width, slot.Height) : new Rectangle(left + (index % columns) * slot.Width, top + (index / columns) * slot.Height, slot.Width, slot.Height);
                 BetterListViewItemBounds bounds = new BetterListViewItemBounds();
                 bounds.BoundsSpacing = spacing;
-                bounds.BoundsOuter = new Rectangle(spacing.Left + outerPadding.Width, spacing.Top + outerPadding.Height, context.CellSize.Width, context.CellSize.Height);
+                bounds.BoundsOuter = new Rectangle(spacing.Left + outerPadding.Width, spacing.Top + outerPadding.Height, slot.Width - 2 * outerPadding.Width, context.CellSize.Height);
                 Rectangle inner = Deflate(bounds.BoundsOuter, context.Layout.ElementInnerPadding);
                 bounds.BoundsInner = inner;
                 BetterListViewSubItemBounds subItemBounds = new BetterListViewSubItemBounds();
@@ -549,7 +600,7 @@ namespace ComponentOwl.BetterListView {
                 Padding textPadding = context.Layout.TextPadding;
                 Size imageSlot = context.ImageSlot;
                 Size imageSize = image != null && imageSlot.Width > 0 ? FitSize(image.Size, imageSlot) : Size.Empty;
-                if (context.View == BetterListViewView.SmallIcon || context.View == BetterListViewView.Tiles) {
+                if (context.View == BetterListViewView.SmallIcon || context.View == BetterListViewView.Tiles || list) {
                     // Check box, image, then the text beside them.
                     int middle = inner.Top + inner.Height / 2;
                     int x = PlaceCheckBox(context.ItemCheckBox(item), inner.Left, middle, rect => bounds.BoundsCheckBox = rect);
@@ -595,7 +646,7 @@ namespace ComponentOwl.BetterListView {
                 AddItem(item, section.Group, bounds);
                 y = spacing.Bottom;
             }
-            return y;
+            return list ? (section.Items.Count > 0 ? columnLeft + slot.Width : columnLeft) : y;
         }
 
         // The painted text's place is measured in the text area when it is first asked for.
@@ -644,6 +695,8 @@ namespace ComponentOwl.BetterListView {
             private int widestContent;
             private int tallestText;
             private bool anyChildren;
+            private int listItemSpace;
+            private int listItemMaximum;
             private readonly Dictionary<Font, int> lineHeights = new Dictionary<Font, int>(new ReferenceComparer<Font>());
 
             public LayoutContext(BetterListView listView, BetterListViewView view, int left) {
@@ -651,7 +704,7 @@ namespace ComponentOwl.BetterListView {
                 View = view;
                 Layout = listView.LayoutItemsCurrent;
                 ImagePadding = Layout.ImagePadding;
-                IsRows = view == BetterListViewView.Details || view == BetterListViewView.List;
+                IsRows = view == BetterListViewView.Details;
                 FullRow = view == BetterListViewView.Details && listView.FullRowSelect;
                 Columns = new List<BetterListViewColumnHeader>();
                 ColumnLefts = new List<int>();
@@ -687,7 +740,7 @@ namespace ComponentOwl.BetterListView {
                 if (image != null) {
                     this.nativeImageMaximum = new Size(Math.Max(this.nativeImageMaximum.Width, image.Width), Math.Max(this.nativeImageMaximum.Height, image.Height));
                 }
-                if (View == BetterListViewView.SmallIcon) {
+                if (View == BetterListViewView.SmallIcon || View == BetterListViewView.List) {
                     this.widestContent = Math.Max(this.widestContent, MeasureWidth(item.SubItems[0].DisplayText, item.Font));
                 }
                 if (!IsRows) {
@@ -727,6 +780,7 @@ namespace ComponentOwl.BetterListView {
                 Size needed;
                 switch (View) {
                     case BetterListViewView.SmallIcon:
+                    case BetterListViewView.List:
                         needed = new Size(check + slotWidth + this.widestContent + text.Horizontal, Math.Max(Math.Max(slotHeight, textHeight + text.Vertical), check));
                         break;
                     case BetterListViewView.Tiles:
@@ -740,6 +794,13 @@ namespace ComponentOwl.BetterListView {
                 int height = Math.Max(Layout.ItemHeight, needed.Height + inner.Vertical);
                 int maximumWidth = Math.Max(1, availableWidth - 2 * Layout.ElementOuterPadding.Width);
                 CellSize = new Size(Math.Min(width, maximumWidth), height);
+                this.listItemSpace = check + slotWidth + text.Horizontal + inner.Horizontal;
+                this.listItemMaximum = maximumWidth;
+            }
+
+            // List view: an item's cell width, its check box, image and text side by side.
+            public int ListItemWidth(BetterListViewItem item) {
+                return Math.Min(this.listItemMaximum, this.listItemSpace + MeasureWidth(item.SubItems[0].DisplayText, item.Font));
             }
 
             // The height DrawString gives a line of the font (a little more than Font.Height).
@@ -767,21 +828,22 @@ namespace ComponentOwl.BetterListView {
             }
 
             // Row height: custom, or the tallest of text (lines as the text holds, wrapped to the
-            // cell, up to the maximum when rows size to their text: in Details view with
-            // AutoSizeItemsInDetailsView or an item's own MaximumTextLines), image and check box,
-            // plus the inner padding.
+            // cell, up to the maximum when rows size to their text: with AutoSizeItemsInDetailsView
+            // or an item's own MaximumTextLines; a cell also for its sub-item's own), image and
+            // check box, plus the inner padding.
             public int RowHeight(BetterListViewItem item, int level, int rowWidth) {
                 if (item.CustomHeight > 0) return item.CustomHeight;
-                bool autoSize = View != BetterListViewView.Details || this.listView.AutoSizeItemsInDetailsView || item.SubItems[0].HasOwnMaximumTextLines;
+                bool autoSize = this.listView.AutoSizeItemsInDetailsView || item.SubItems[0].HasOwnMaximumTextLines;
                 int cells = Math.Max(1, Columns.Count);
                 int text = 0;
                 int below = 0;
                 for (int index = 0; index < cells && index < item.SubItems.Count; index++) {
                     BetterListViewSubItem subItem = item.SubItems[index];
                     int maximumLines = Math.Max(1, subItem.MaximumTextLines);
+                    bool fit = autoSize || subItem.HasOwnMaximumTextLines;
                     // Without auto-sizing every Details row holds the layout's number of lines.
-                    int lines = autoSize ? 1 : Math.Max(1, Layout.MaximumTextLines);
-                    if (autoSize && maximumLines > 1) {
+                    int lines = fit ? 1 : Math.Max(1, Layout.MaximumTextLines);
+                    if (fit && maximumLines > 1) {
                         int width = (Columns.Count > 0 ? Columns[index].Width : rowWidth) - Layout.ElementInnerPadding.Horizontal - Layout.TextPadding.Horizontal;
                         if (index == 0) {
                             width -= level * Indent + (Tree ? ExpandButtonSlot : 0) + (ItemCheckBox(item) != CheckBoxKind.None ? CheckBoxSize + Gap : 0);

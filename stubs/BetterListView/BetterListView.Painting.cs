@@ -526,7 +526,9 @@ namespace ComponentOwl.BetterListView {
 
         // Draws up to the given number of lines of text (as many as the bounds hold), aligned in the
         // bounds. Wrapped text goes in one box whose last line is trimmed; text that does not wrap is
-        // drawn line by line, each line trimmed on its own (or clipped, without trimming).
+        // drawn line by line, each line trimmed on its own (or clipped, without trimming). Each box is
+        // a few pixels taller than its lines, in the same place, so that GDI+ clips no stroke that
+        // reaches past them (underscores, descenders).
         private static void DrawText(Graphics graphics, string text, Font font, Color color, Rectangle bounds, TextAlignmentHorizontal alignHorizontal, TextAlignmentVertical alignVertical, TextTrimming trimming, int maximumLines, bool wrap, bool hotkeyPrefix) {
             if (string.IsNullOrEmpty(text) || bounds.Width <= 0) return;
             int lineHeight = MeasureLineHeight(font);
@@ -544,16 +546,18 @@ namespace ComponentOwl.BetterListView {
             int height = (wrap ? lines : shown.Length) * lineHeight;
             int spare = bounds.Height - height;
             int top = bounds.Top + (alignVertical == TextAlignmentVertical.Top ? 0 : alignVertical == TextAlignmentVertical.Bottom ? spare : spare / 2);
+            const int overhang = 3;
             using (StringFormat format = CreateStringFormat(alignHorizontal, alignVertical, trimming, 0, hotkeyPrefix))
             using (SolidBrush brush = new SolidBrush(color)) {
                 format.FormatFlags |= trimming == TextTrimming.None && !wrap ? StringFormatFlags.NoWrap : StringFormatFlags.LineLimit;
                 if (wrap) {
-                    graphics.DrawString(shownText, font, brush, new Rectangle(bounds.Left, top, bounds.Width, height), format);
+                    int above = alignVertical == TextAlignmentVertical.Top ? 0 : alignVertical == TextAlignmentVertical.Bottom ? 2 * overhang : overhang;
+                    graphics.DrawString(shownText, font, brush, new Rectangle(bounds.Left, top - above, bounds.Width, height + 2 * overhang), format);
                     return;
                 }
                 format.LineAlignment = StringAlignment.Center;
                 for (int line = 0; line < shown.Length; line++) {
-                    graphics.DrawString(shown[line].TrimEnd('\r'), font, brush, new Rectangle(bounds.Left, top + line * lineHeight, bounds.Width, lineHeight), format);
+                    graphics.DrawString(shown[line].TrimEnd('\r'), font, brush, new Rectangle(bounds.Left, top + line * lineHeight - overhang, bounds.Width, lineHeight + 2 * overhang), format);
                 }
             }
         }

@@ -92,10 +92,12 @@ namespace ComponentOwl.Samples.Tests {
         public void ThreeStateCheckBoxesCycleAsTheOptionsSay() {
             var sample = new CheckBoxesSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (SampleHost.Show(sample)) {
+            using (SampleHost.Show(sample, 400, 120)) {
                 Control options = sample.OptionsControl;
                 BetterListViewItem fred = listView.Items[0], radio = listView.Items[5];
                 Assert.Equal(BetterListViewView.List, listView.View);
+                // List view: the items flow down, then on in the next column.
+                Assert.True(radio.Bounds.BoundsOuter.Left > fred.Bounds.BoundsOuter.Right);
                 Assert.Equal(BetterListViewCheckBoxes.ThreeState, listView.CheckBoxes);
                 Assert.True(listView.Items[3].Bounds.BoundsCheckBox.IsEmpty);
 
@@ -254,7 +256,7 @@ namespace ComponentOwl.Samples.Tests {
             string root = Path.Combine(Path.GetTempPath(), "blv-explorer-" + Guid.NewGuid().ToString("N").Substring(0, 8));
             Directory.CreateDirectory(Path.Combine(root, "alpha", "inner"));
             Directory.CreateDirectory(Path.Combine(root, "beta"));
-            File.WriteAllText(Path.Combine(root, "notes.txt"), "1234");
+            File.WriteAllText(Path.Combine(root, "a_b.txt"), "1234");
             try {
                 var sample = new FileExplorerSampleControl();
                 var files = (BetterListView.BetterListView) sample.Component;
@@ -277,8 +279,16 @@ namespace ComponentOwl.Samples.Tests {
                     Assert.Equal(new[] { current }, folders.SelectedItems);
                     // Folders first (in the order the file system gives them), then the files with their sizes.
                     Assert.Equal(new[] { "alpha", "beta" }, Texts(files.Items.Take(2)).OrderBy(text => text));
-                    Assert.Equal("notes.txt", files.Items[2].Text);
+                    Assert.Equal("a_b.txt", files.Items[2].Text);
                     Assert.Equal(4L, files.Items[2].SubItems[2].Key);
+                    // The underscore is drawn: its ink goes lower than that of a name without one.
+                    using (Bitmap bitmap = Paint(files)) {
+                        Func<BetterListViewItem, int> lowestInk = item => {
+                            Rectangle text = item.Bounds.SubItemBounds[0].BoundsText;
+                            return Enumerable.Range(text.Top, text.Height + 4).Last(y => InkSpan(bitmap, new Rectangle(text.Left, y, text.Width, 1)).Item1 != int.MaxValue) - text.Top;
+                        };
+                        Assert.True(lowestInk(files.Items[2]) > lowestInk(files.Items.Single(item => item.Text == "beta")));
+                    }
                     // Expanding loads the next level: alpha has its child.
                     UserInput.Key(folders, Keys.Right);
                     Assert.Equal(new[] { "alpha", "beta" }, Texts(current.ChildItems));
@@ -337,6 +347,13 @@ namespace ComponentOwl.Samples.Tests {
                 UserInput.Click(listView, UserInput.Middle(ungrouped.Bounds.SubItemBounds[0].BoundsText));
                 UserInput.Click(listView, UserInput.Middle(listView.GetBounds(pictures).BoundsText));
                 Assert.Equal(new[] { ungrouped }, listView.SelectedItems);
+
+                // Horizontal: List view; in a short list a group's items take more than one column.
+                UserInput.Click(SampleHost.Named<RadioButton>(options, "radioButtonGroupLayoutHorizontal"), new Point(5, 5));
+                listView.Height = 100;
+                Assert.Equal(BetterListViewView.List, listView.View);
+                Assert.True(pictures.Items[2].Bounds.BoundsOuter.Left > pictures.Items[0].Bounds.BoundsOuter.Right);
+                listView.Height = 500;
 
                 // The custom layout takes the view from the combo box; the sample's thumbnail settings stay.
                 UserInput.Click(SampleHost.Named<RadioButton>(options, "radioButtonGroupLayoutCustom"), new Point(5, 5));
@@ -546,8 +563,8 @@ namespace ComponentOwl.Samples.Tests {
             var listView = (BetterListView.BetterListView) sample.Component;
             using (SampleHost.Show(sample, 640, 512)) {
                 Control options = sample.OptionsControl;
-                BetterListViewItem none = listView.Groups[1].Items[0], layout = listView.Groups[1].Items[1];
-                int oneLine = none.Bounds.BoundsOuter.Height;
+                BetterListViewItem trimmed = listView.Groups[0].Items[0], none = listView.Groups[1].Items[0], layout = listView.Groups[1].Items[1];
+                int oneLine = trimmed.Bounds.BoundsOuter.Height;
                 int itemsTop = listView.Items[0].Bounds.BoundsOuter.Top;
                 Assert.Equal(BetterListViewTextWrapping.None, none.SubItems[1].TextWrapping);
                 Assert.Equal(BetterListViewTextWrapping.Layout, layout.SubItems[1].TextWrapping);
@@ -556,10 +573,10 @@ namespace ComponentOwl.Samples.Tests {
                 SampleHost.Named<CheckBox>(options, "checkBoxMultiLineColumns").Checked = false;
                 Assert.Equal(2, listView.LayoutItemsCurrent.MaximumTextLines);
                 Assert.Equal(1, listView.LayoutColumns.MaximumTextLines);
-                Assert.InRange(none.Bounds.BoundsOuter.Height, 2 * oneLine - 8, 2 * oneLine);
+                Assert.InRange(trimmed.Bounds.BoundsOuter.Height, 2 * oneLine - 8, 2 * oneLine);
                 Assert.True(listView.Items[0].Bounds.BoundsOuter.Top < itemsTop);
 
-                // Both wrapping rows show two lines: without wrapping the text's own lines, with wrapping the first one wrapped.
+                // Both wrapping rows show two lines or more: without wrapping the text's own lines, with wrapping the first one wrapped.
                 using (Bitmap bitmap = Paint(listView)) {
                     Func<BetterListViewItem, int, bool> inked = (item, line) => {
                         Rectangle text = item.Bounds.SubItemBounds[1].BoundsText;

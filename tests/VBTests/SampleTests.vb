@@ -140,13 +140,15 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
         Sub()
           Dim sample As New CheckBoxesSampleControl()
           Dim listView = CType(sample.Component, BetterListView)
-          Using ShowSample(sample, New Size(400, 300))
+          Using ShowSample(sample, New Size(400, 120))
             Dim options = sample.OptionsControl
             Dim fred = listView.Items(0)
             Dim rss = listView.Items(3)
             Dim changes As New List(Of String)
             AddHandler listView.ItemChecked, Sub(sender, e) changes.Add(e.Item.Text & ":" & e.NewCheckState.ToString())
             Assert.Equal(BetterListViewView.List, listView.View)
+            ' List view: the items flow down, then on in the next column.
+            Assert.True(listView.Items(5).Bounds.BoundsOuter.Left > fred.Bounds.BoundsOuter.Right)
 
             ' A click on the box goes checked, indeterminate, unchecked; the box is left of the text.
             Dim box As New Point(TextOf(fred).Left - 12, TextMiddle(fred).Y)
@@ -590,6 +592,9 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
             ' "&Text" shows its ampersand only without the hotkey prefix.
             Dim hotkeys = listView.Groups(2)
             Assert.True(TextOf(hotkeys.Items(0), 1).Width > TextOf(hotkeys.Items(1), 1).Width)
+            ' The wrapping rows take the lines of their own four-line limit: the wrapped one more.
+            Dim wrapping = listView.Groups(1)
+            Assert.True(wrapping.Items(1).Bounds.BoundsOuter.Height > wrapping.Items(0).Bounds.BoundsOuter.Height)
 
             ' Hovering a sample text brings up its row's explanation.
             Dim toolTipText As Func(Of String) = Function() CStr(GetType(BetterListView).GetProperty("ToolTipText", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(listView))
