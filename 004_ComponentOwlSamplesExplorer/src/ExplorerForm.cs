@@ -28,11 +28,7 @@ namespace ComponentOwl.SamplesExplorer {
             "ComponentOwl.BetterListView.Samples.VB",
         } ;
 
-        private readonly List<ComponentItem>                    componentItems  =  new List<ComponentItem>() ;
-
         private readonly BetterThumbnailBrowser.BetterThumbnailBrowser  thumbnailBrowser ;
-
-        private readonly SamplesLoadingProvider                 loadingProvider ;
 
         private readonly Panel                                  panelContent ;
 
@@ -64,15 +60,13 @@ namespace ComponentOwl.SamplesExplorer {
                 string         language ;
                 ComponentItem  componentItem  =  CreateComponentItem( Assembly.Load( assemblyName ), out language ) ;
 
-                componentItems.Add( componentItem ) ;
-
                 foreach ( SampleItem sampleItem in componentItem.Samples )
                     thumbnailBrowser.Items.Add( new BetterThumbnailBrowserItem { Text = sampleItem.Name + " (" + language + ")", Tag = sampleItem } ) ;
             }
 
             thumbnailBrowser.SelectedItemChanged  +=  (sender, e) => ShowSample( (SampleItem) thumbnailBrowser.SelectedItem.Tag ) ;
 
-            loadingProvider  =  new SamplesLoadingProvider( thumbnailBrowser ) ;
+            new SamplesLoadingProvider( thumbnailBrowser ) ;
             thumbnailBrowser.StartLoading() ;
         }
 

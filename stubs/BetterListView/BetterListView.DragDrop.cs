@@ -44,7 +44,6 @@ namespace ComponentOwl.BetterListView {
         // The items being dragged within the list and where they would go.
         private sealed class ItemDrag {
             public List<BetterListViewItem> Items;
-            public IDataObject Data;
             public DropTarget Target;
         }
 
@@ -186,7 +185,7 @@ namespace ComponentOwl.BetterListView {
             // Input that does not come from a pressed mouse button (sent to the handlers), or no
             // drag out of the list: the items are dragged within the list only.
             if (reorder) {
-                this.itemDrag = new ItemDrag { Items = items, Data = data };
+                this.itemDrag = new ItemDrag { Items = items };
                 UpdateItemDrag(location);
             }
             return true;
@@ -195,7 +194,7 @@ namespace ComponentOwl.BetterListView {
         private void UpdateItemDrag(Point location) {
             ItemDrag drag = this.itemDrag;
             UpdateAutoExpand(location);
-            BetterListViewDragDropEffectSettingEventArgs effectArgs = new BetterListViewDragDropEffectSettingEventArgs(drag.Data, DragDropEffects.Move, true);
+            BetterListViewDragDropEffectSettingEventArgs effectArgs = new BetterListViewDragDropEffectSettingEventArgs(DragDropEffects.Move, true);
             RaiseDragDropEffectSetting(effectArgs);
             drag.Target = effectArgs.Effect != DragDropEffects.None ? ReorderTarget(location, drag.Items) : null;
             SetDragInsertionMark(drag.Target);
@@ -282,7 +281,7 @@ namespace ComponentOwl.BetterListView {
             else if ((e.AllowedEffect & DragDropEffects.Move) != 0) effect = DragDropEffects.Move;
             else if ((e.AllowedEffect & DragDropEffects.Copy) != 0) effect = DragDropEffects.Copy;
             else if ((e.AllowedEffect & DragDropEffects.Link) != 0) effect = DragDropEffects.Link;
-            BetterListViewDragDropEffectSettingEventArgs effectArgs = new BetterListViewDragDropEffectSettingEventArgs(e.Data, effect, reorder);
+            BetterListViewDragDropEffectSettingEventArgs effectArgs = new BetterListViewDragDropEffectSettingEventArgs(effect, reorder);
             RaiseDragDropEffectSetting(effectArgs);
             effect = reorder ? effectArgs.Effect : effectArgs.Effect & e.AllowedEffect;
             DropTarget target = reorder ? ReorderTarget(location, ownItems) : ItemDropTarget(location);
@@ -392,7 +391,7 @@ namespace ComponentOwl.BetterListView {
                 index = target.Item.Index + (target.Part == BetterListViewDropPart.AfterItem ? 1 : 0);
                 if (parent == null) group = SectionGroup(target.Item);
             }
-            RaiseItemReorder(new BetterListViewItemReorderEventArgs(new BetterListViewItemCollection(items), new BetterListViewAddress(parent, index)));
+            RaiseItemReorder(new BetterListViewItemReorderEventArgs(new BetterListViewItemCollection(items), new BetterListViewAddress(index)));
             if (DataSource != null || items.Any(item => !ReferenceEquals(item.ListView, this))) return;
             BeginUpdate();
             try {
@@ -515,7 +514,7 @@ namespace ComponentOwl.BetterListView {
             RaiseColumnReorder(eventArgs);
             if (eventArgs.Cancel) return;
             if (ColumnReorderMode != BetterListViewColumnReorderMode.Manual) MoveColumn(source, target);
-            RaiseColumnReordered(new BetterListViewColumnReorderedEventArgs(source, target));
+            RaiseColumnReordered(new BetterListViewColumnReorderedEventArgs());
         }
 
         // Moves a column with its cells (sub-item i stays under column i) and its sort state.

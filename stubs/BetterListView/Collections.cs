@@ -25,9 +25,6 @@ namespace ComponentOwl.BetterListView {
             }
         }
 
-        internal BetterListViewItemCollection() {
-        }
-
         internal BetterListViewItemCollection(BetterListView ownerListView) {
             this.ownerListView = ownerListView;
         }
@@ -222,13 +219,6 @@ namespace ComponentOwl.BetterListView {
             return GetEnumerator();
         }
 
-        internal int IndexOf(BetterListViewItem item) {
-            if (IsTree) {
-                return item != null && ReferenceEquals(item.ownerCollection, this) ? item.index : -1;
-            }
-            return InnerList.IndexOf(item);
-        }
-
         internal bool Remove(BetterListViewItem item) {
             if (item == null) {
                 return false;
@@ -249,10 +239,6 @@ namespace ComponentOwl.BetterListView {
                 return true;
             }
             return list.Remove(item);
-        }
-
-        internal void RemoveAt(int index) {
-            Remove(InnerList[index]);
         }
 
         // Reorders a list's or item's items in place (sorting); no item changes owner.
@@ -425,7 +411,7 @@ namespace ComponentOwl.BetterListView {
         }
     }
 
-    public class BetterListViewColumnHeaderCollection : IEnumerable<BetterListViewColumnHeader> {
+    public class BetterListViewColumnHeaderCollection {
         private readonly List<BetterListViewColumnHeader> list = new List<BetterListViewColumnHeader>();
         private readonly BetterListView ownerListView;
 
@@ -478,10 +464,6 @@ namespace ComponentOwl.BetterListView {
             }
         }
 
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
-        }
-
         internal int IndexOf(BetterListViewColumnHeader columnHeader) {
             return list.IndexOf(columnHeader);
         }
@@ -495,7 +477,7 @@ namespace ComponentOwl.BetterListView {
         }
     }
 
-    public class BetterListViewGroupCollection : IEnumerable<BetterListViewGroup> {
+    public class BetterListViewGroupCollection {
         private readonly List<BetterListViewGroup> list = new List<BetterListViewGroup>();
         private readonly BetterListView ownerListView;
 
@@ -544,10 +526,6 @@ namespace ComponentOwl.BetterListView {
             for (int i = 0; i < list.Count; i++) {
                 yield return list[i];
             }
-        }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
         }
 
         internal int IndexOf(BetterListViewGroup group) {
@@ -635,7 +613,7 @@ namespace ComponentOwl.BetterListView {
     }
 
     // Indices (in Items, ascending) of the selected top-level items.
-    public class BetterListViewSelectedIndexCollection : IEnumerable<int> {
+    public class BetterListViewSelectedIndexCollection {
         private readonly BetterListView ownerListView;
 
         internal BetterListViewSelectedIndexCollection(BetterListView ownerListView) {
@@ -676,24 +654,12 @@ namespace ComponentOwl.BetterListView {
         public IEnumerator<int> GetEnumerator() {
             return Indices.GetEnumerator();
         }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
-        }
     }
 
-    public class BetterListViewToolTipInfoCollection : IEnumerable<BetterListViewToolTipInfo> {
+    public class BetterListViewToolTipInfoCollection {
         private readonly List<BetterListViewToolTipInfo> list = new List<BetterListViewToolTipInfo>();
 
         internal BetterListViewToolTipInfoCollection() {
-        }
-
-        internal int Count {
-            get { return list.Count; }
-        }
-
-        internal BetterListViewToolTipInfo this[int index] {
-            get { return list[index]; }
         }
 
         public void Add(BetterListViewToolTipInfo toolTipInfo) {
@@ -707,22 +673,14 @@ namespace ComponentOwl.BetterListView {
                 yield return list[i];
             }
         }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
-        }
     }
 
     // Check states parallel to an item list (CheckedItemsChanged).
-    public class BetterListViewCheckStateCollection : IEnumerable<CheckState> {
+    public class BetterListViewCheckStateCollection {
         private readonly List<CheckState> list;
 
         internal BetterListViewCheckStateCollection(IEnumerable<CheckState> checkStates) {
             list = new List<CheckState>(checkStates);
-        }
-
-        internal int Count {
-            get { return list.Count; }
         }
 
         public CheckState this[int index] {
@@ -732,14 +690,10 @@ namespace ComponentOwl.BetterListView {
         public IEnumerator<CheckState> GetEnumerator() {
             return list.GetEnumerator();
         }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
-        }
     }
 
     // The columns the list is sorted by, first key first.
-    public class BetterListViewSortList : IEnumerable<BetterListViewSortInfo> {
+    public class BetterListViewSortList {
         private readonly List<BetterListViewSortInfo> list = new List<BetterListViewSortInfo>();
 
         internal BetterListViewSortList() {
@@ -775,17 +729,13 @@ namespace ComponentOwl.BetterListView {
                 yield return list[i];
             }
         }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
-        }
     }
 }
 
 namespace ComponentOwl.BetterListView.Collections {
 
     // A set that enumerates in insertion order.
-    public class Set<T> : IEnumerable<T> {
+    public class Set<T> {
         private readonly List<T> list = new List<T>();
         private readonly HashSet<T> set = new HashSet<T>();
 
@@ -801,10 +751,6 @@ namespace ComponentOwl.BetterListView.Collections {
 
         public IEnumerator<T> GetEnumerator() {
             return list.GetEnumerator();
-        }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
         }
     }
 }

@@ -25,7 +25,6 @@ namespace ComponentOwl.BetterListView {
     public class BetterListViewAddress {
         internal BetterListViewAddress(BetterListViewItem item) {
             Item = item;
-            ParentItem = item.ParentItem;
             Index = item.Index;
         }
 
@@ -34,8 +33,7 @@ namespace ComponentOwl.BetterListView {
             Index = group.Index;
         }
 
-        internal BetterListViewAddress(BetterListViewItem parentItem, int index) {
-            ParentItem = parentItem;
+        internal BetterListViewAddress(int index) {
             Index = index;
         }
 
@@ -43,8 +41,6 @@ namespace ComponentOwl.BetterListView {
 
         // The item at the address (null for a group or a position after the last item).
         internal BetterListViewItem Item { get; private set; }
-
-        internal BetterListViewItem ParentItem { get; private set; }
 
         internal BetterListViewGroup Group { get; private set; }
     }

@@ -1,14 +1,13 @@
 // Stand-in for the BetterListView library: the elements of a list (items, sub-items, columns, groups).
 // Style getters return the value in effect (own value, else the list's, else a default), so the
 // painting code can read them as they are.
-using System.Collections;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
 
 namespace ComponentOwl.BetterListView {
 
-    public class BetterListViewItem : IEnumerable<BetterListViewItem> {
+    public class BetterListViewItem {
         private static long sequenceCounter;
 
         private BetterListViewSubItemCollection subItems;
@@ -347,10 +346,6 @@ namespace ComponentOwl.BetterListView {
 
         public IEnumerator<BetterListViewItem> GetEnumerator() {
             return childItems.GetEnumerator();
-        }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
         }
 
         internal void Refresh() {
@@ -715,10 +710,6 @@ namespace ComponentOwl.BetterListView {
             this.width = width;
         }
 
-        internal BetterListView ListView {
-            get { return listView; }
-        }
-
         public int Index {
             get { return listView == null ? -1 : listView.Columns.IndexOf(this); }
         }
@@ -855,7 +846,7 @@ namespace ComponentOwl.BetterListView {
         }
     }
 
-    public class BetterListViewGroup : IEnumerable<BetterListViewItem> {
+    public class BetterListViewGroup {
         internal BetterListView listView;
 
         private readonly BetterListViewItemCollection items;
@@ -969,10 +960,6 @@ namespace ComponentOwl.BetterListView {
 
         public IEnumerator<BetterListViewItem> GetEnumerator() {
             return items.GetEnumerator();
-        }
-
-        IEnumerator IEnumerable.GetEnumerator() {
-            return GetEnumerator();
         }
 
         internal void Refresh() {

@@ -83,9 +83,6 @@ namespace ComponentOwl.BetterListView {
 
     // Enter accepts, Escape cancels, leaving the editor accepts.
     public class BetterListViewTextBoxEmbeddedControl : TextBox, IBetterListViewEmbeddedControl {
-        public BetterListViewTextBoxEmbeddedControl() {
-        }
-
         public event EventHandler RequestAccept;
 
         public event EventHandler RequestCancel;
@@ -123,9 +120,6 @@ namespace ComponentOwl.BetterListView {
     }
 
     public class BetterListViewComboBoxEmbeddedControl : ComboBox, IBetterListViewEmbeddedControl {
-        public BetterListViewComboBoxEmbeddedControl() {
-        }
-
         public event EventHandler RequestAccept;
 
         public event EventHandler RequestCancel;

@@ -47,14 +47,6 @@ namespace ComponentOwl.BetterListView {
     }
 
     public class BetterListViewColumnReorderedEventArgs : EventArgs {
-        internal BetterListViewColumnReorderedEventArgs(int indexSource, int indexTarget) {
-            IndexSource = indexSource;
-            IndexTarget = indexTarget;
-        }
-
-        internal int IndexSource { get; private set; }
-
-        internal int IndexTarget { get; private set; }
     }
 
     public class BetterListViewItemReorderEventArgs : EventArgs {
@@ -93,13 +85,10 @@ namespace ComponentOwl.BetterListView {
     }
 
     public class BetterListViewDragDropEffectSettingEventArgs : EventArgs {
-        internal BetterListViewDragDropEffectSettingEventArgs(IDataObject data, DragDropEffects effect, bool isItemReorder) {
-            Data = data;
+        internal BetterListViewDragDropEffectSettingEventArgs(DragDropEffects effect, bool isItemReorder) {
             Effect = effect;
             IsItemReorder = isItemReorder;
         }
-
-        internal IDataObject Data { get; private set; }
 
         public DragDropEffects Effect { get; set; }
 

@@ -5,23 +5,19 @@ using System.Windows.Forms;
 
 namespace ComponentOwl.BetterListView {
 
-    // Size of an image slot: from MinimumSize to MaximumSize (a single size gives both).
+    // Size of an image slot; the layout reads only the maximum (a single size gives it).
     public class BetterListViewImageSize {
         public BetterListViewImageSize(int size)
             : this(new Size(size, size)) {
         }
 
         public BetterListViewImageSize(int minimumSize, int maximumSize) {
-            MinimumSize = new Size(minimumSize, minimumSize);
             MaximumSize = new Size(maximumSize, maximumSize);
         }
 
         public BetterListViewImageSize(Size size) {
-            MinimumSize = size;
             MaximumSize = size;
         }
-
-        internal Size MinimumSize { get; private set; }
 
         internal Size MaximumSize { get; private set; }
     }
@@ -45,7 +41,6 @@ namespace ComponentOwl.BetterListView {
 
         internal BetterListViewLayoutItems(BetterListView owner, BetterListViewView view) {
             this.owner = owner;
-            View = view;
             switch (view) {
                 case BetterListViewView.LargeIcon:
                     imageSize = new BetterListViewImageSize(32);
@@ -80,8 +75,6 @@ namespace ComponentOwl.BetterListView {
                     break;
             }
         }
-
-        internal BetterListViewView View { get; private set; }
 
         public bool AutoSizeImages {
             get { return autoSizeImages; }

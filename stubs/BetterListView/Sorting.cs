@@ -1,6 +1,5 @@
 // Stand-in for the BetterListView library: item comparers and sort column information.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.Globalization;
 
@@ -20,12 +19,9 @@ namespace ComponentOwl.BetterListView {
     // Compares items column by column along the sort list: by SubItem.Key where both cells have
     // one (numbers and dates by value) and always for KeyComparer columns, else (and on equal
     // keys) by text.
-    public class BetterListViewItemComparer : IComparer<BetterListViewItem>, IComparer {
+    public class BetterListViewItemComparer : IComparer<BetterListViewItem> {
         private readonly List<BetterListViewSortInfo> sortInfos = new List<BetterListViewSortInfo>();
         private readonly List<BetterListViewSortMethod> sortMethods = new List<BetterListViewSortMethod>();
-
-        public BetterListViewItemComparer() {
-        }
 
         // useSortMethods: compare each column the way its SortMethod says (else all by text).
         public void SetSortList(BetterListViewSortList sortList, BetterListViewColumnHeaderCollection columns, bool useSortMethods) {
@@ -74,10 +70,6 @@ namespace ComponentOwl.BetterListView {
                 }
             }
             return 0;
-        }
-
-        int IComparer.Compare(object x, object y) {
-            return Compare(x as BetterListViewItem, y as BetterListViewItem);
         }
 
         internal virtual int CompareText(string textA, string textB) {

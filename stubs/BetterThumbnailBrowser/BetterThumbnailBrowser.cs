@@ -9,7 +9,7 @@ using System.Windows.Forms;
 
 namespace ComponentOwl.BetterThumbnailBrowser {
     /// <summary>
-    /// Shows its items as a grid of thumbnails (the image where one is set, the text below it), lets the user
+    /// Shows its items as a grid of thumbnails (an image frame, the text below it), lets the user
     /// choose one with the mouse, and loads the items through its loading provider.
     /// </summary>
     public class BetterThumbnailBrowser : ScrollableControl {
@@ -51,9 +51,6 @@ namespace ComponentOwl.BetterThumbnailBrowser {
         /// when the control has no window yet, loading starts when it gets one.
         /// </summary>
         public void StartLoading() {
-            if (LoadingProvider == null)
-                throw new InvalidOperationException("No loading provider has been created for this browser.");
-
             if (!IsHandleCreated) {
                 loadingPending = true;
                 return;
@@ -140,8 +137,6 @@ namespace ComponentOwl.BetterThumbnailBrowser {
 
                 Rectangle imageBounds = new Rectangle(inner.X + (inner.Width - ImageSize.Width) / 2, inner.Y + 4, ImageSize.Width, ImageSize.Height);
                 e.Graphics.FillRectangle(SystemBrushes.Control, imageBounds);
-                if (item.Image != null)
-                    e.Graphics.DrawImage(item.Image, FitImage(item.Image.Size, imageBounds));
                 e.Graphics.DrawRectangle(SystemPens.ControlDark, imageBounds);
 
                 Rectangle textBounds = Rectangle.FromLTRB(inner.Left, imageBounds.Bottom + 2, inner.Right, inner.Bottom);
@@ -149,12 +144,6 @@ namespace ComponentOwl.BetterThumbnailBrowser {
                     selected ? SystemColors.HighlightText : ForeColor,
                     TextFormatFlags.HorizontalCenter | TextFormatFlags.WordBreak | TextFormatFlags.EndEllipsis);
             }
-        }
-
-        private static Rectangle FitImage(Size image, Rectangle bounds) {
-            float scale = Math.Min(1f, Math.Min((float) bounds.Width / image.Width, (float) bounds.Height / image.Height));
-            Size size = new Size((int) (image.Width * scale), (int) (image.Height * scale));
-            return new Rectangle(bounds.X + (bounds.Width - size.Width) / 2, bounds.Y + (bounds.Height - size.Height) / 2, size.Width, size.Height);
         }
 
         protected override void OnMouseDown(MouseEventArgs e) {
@@ -176,7 +165,7 @@ namespace ComponentOwl.BetterThumbnailBrowser {
         }
 
         /// <summary>
-        /// Lays the browser out again whenever its items change.
+        /// Lays the browser out again whenever an item is added.
         /// </summary>
         private sealed class ItemCollection : Collection<BetterThumbnailBrowserItem> {
             private readonly BetterThumbnailBrowser owner;
@@ -186,32 +175,7 @@ namespace ComponentOwl.BetterThumbnailBrowser {
             }
 
             protected override void InsertItem(int index, BetterThumbnailBrowserItem item) {
-                if (item == null)
-                    throw new ArgumentNullException("item");
-
                 base.InsertItem(index, item);
-                owner.UpdateLayout();
-            }
-
-            protected override void SetItem(int index, BetterThumbnailBrowserItem item) {
-                if (item == null)
-                    throw new ArgumentNullException("item");
-
-                base.SetItem(index, item);
-                owner.UpdateLayout();
-            }
-
-            protected override void RemoveItem(int index) {
-                if (this[index] == owner.selectedItem)
-                    owner.selectedItem = null;
-
-                base.RemoveItem(index);
-                owner.UpdateLayout();
-            }
-
-            protected override void ClearItems() {
-                owner.selectedItem = null;
-                base.ClearItems();
                 owner.UpdateLayout();
             }
         }

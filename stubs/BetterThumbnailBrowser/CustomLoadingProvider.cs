@@ -1,6 +1,5 @@
 // Stand-in for the thumbnail browser library: only what the Samples Explorer calls.
 
-using System;
 using System.Drawing;
 
 namespace ComponentOwl.BetterThumbnailBrowser {
@@ -11,9 +10,6 @@ namespace ComponentOwl.BetterThumbnailBrowser {
     /// </summary>
     public abstract class CustomLoadingProvider {
         protected CustomLoadingProvider(BetterThumbnailBrowser thumbnailBrowser) {
-            if (thumbnailBrowser == null)
-                throw new ArgumentNullException("thumbnailBrowser");
-
             thumbnailBrowser.LoadingProvider = this;
         }
 

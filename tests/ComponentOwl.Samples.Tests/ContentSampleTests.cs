@@ -65,7 +65,7 @@ namespace ComponentOwl.Samples.Tests {
                 Func<string, RadioButton> source = text => GalleryTests.Find<RadioButton>(sample.OptionsControl).Single(button => button.Text == text);
 
                 // The default source, List<Person>, with the sample's own columns.
-                Assert.Equal(new[] { "Person Name", "Person age (years)", "Male/Female" }, listView.Columns.Select(column => column.Text));
+                Assert.Equal(new[] { "Person Name", "Person age (years)", "Male/Female" }, Enumerable.Range(0, listView.Columns.Count).Select(column => listView.Columns[column].Text));
                 Assert.Equal(new[] { "Lucy Linsey", "67", "Female" }, Row(listView.Items[0]));
 
                 source("String[]").Checked = true;
@@ -105,10 +105,14 @@ namespace ComponentOwl.Samples.Tests {
 
         // Columns, groups and items (depth-first) with the properties the sample sets.
         private static List<string> Describe(BetterListView.BetterListView listView) {
-            var lines = listView.Columns.Select(column => "column " + column.Text + " " + column.Width + " " + column.Font).ToList();
-            lines.AddRange(listView.Groups.Select(group => "group " + group.Header + ": " + string.Join(", ", group.Items.Select(item => item.Text))));
-            lines.AddRange(listView.Select(item => "item " + item.Level + " " + item.Selectable + " " + item.AllowShowExpandButton + " " + item.ForeColor.ToArgb() + " " +
-                string.Join(" | ", item.SubItems.Select(subItem => subItem.Text + " " + subItem.Font + " " + subItem.ForeColor.ToArgb() + " " + subItem.AlignHorizontal))));
+            var lines = new List<string>();
+            foreach (BetterListViewColumnHeader column in listView.Columns)
+                lines.Add("column " + column.Text + " " + column.Width + " " + column.Font);
+            foreach (BetterListViewGroup group in listView.Groups)
+                lines.Add("group " + group.Header + ": " + string.Join(", ", group.Items.Select(item => item.Text)));
+            foreach (BetterListViewItem item in listView)
+                lines.Add("item " + item.Level + " " + item.Selectable + " " + item.AllowShowExpandButton + " " + item.ForeColor.ToArgb() + " " +
+                    string.Join(" | ", item.SubItems.Select(subItem => subItem.Text + " " + subItem.Font + " " + subItem.ForeColor.ToArgb() + " " + subItem.AlignHorizontal)));
             return lines;
         }
 

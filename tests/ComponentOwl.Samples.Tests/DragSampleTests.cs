@@ -1,9 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
-using System.Drawing.Imaging;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using ComponentOwl.BetterListView;
 using ComponentOwl.BetterListView.Samples.CSharp;
@@ -102,7 +100,7 @@ namespace ComponentOwl.Samples.Tests {
 
                 // A half-transparent blue line along the top of the first child's row, nowhere else.
                 Rectangle row = firstChild.Bounds.BoundsOuter;
-                using (Bitmap bitmap = Paint(listView)) {
+                using (Bitmap bitmap = SampleHost.Paint(listView)) {
                     Func<int, int, bool> blue = (x, y) => { Color pixel = bitmap.GetPixel(x, y); return pixel.B > 200 && pixel.R < 160 && pixel.G < 160; };
                     Assert.True(Enumerable.Range(row.Left + 20, row.Width - 40).All(x => blue(x, row.Top + 1)));
                     Rectangle other = listView.Items[0].Bounds.BoundsOuter;
@@ -111,18 +109,9 @@ namespace ComponentOwl.Samples.Tests {
 
                 // Not enabled: drawn grey.
                 UserInput.Click(SampleHost.Named<CheckBox>(sample.OptionsControl, "checkBoxEnabled"), new Point(5, 5));
-                using (Bitmap bitmap = Paint(listView))
+                using (Bitmap bitmap = SampleHost.Paint(listView))
                     Assert.Equal(SystemColors.GrayText.ToArgb(), bitmap.GetPixel(row.Left + 200, row.Top + 1).ToArgb());
             }
-        }
-
-        // The list view as it paints itself.
-        private static Bitmap Paint(BetterListView.BetterListView listView) {
-            var bitmap = new Bitmap(listView.Width, listView.Height, PixelFormat.Format32bppArgb);
-            using (Graphics graphics = Graphics.FromImage(bitmap)) {
-                typeof(Control).GetMethod("OnPaint", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(listView, new object[] { new PaintEventArgs(graphics, listView.ClientRectangle) });
-            }
-            return bitmap;
         }
     }
 }

@@ -167,7 +167,7 @@ namespace ComponentOwl.Samples.Tests {
             var listView = (BetterListView.BetterListView) sample.Component;
             using (ShowSample(sample)) {
                 BetterListViewItem lamp = listView.Groups[0].Items[1];
-                string[] before = listView.Select(item => string.Join("|", item.SubItems.Select(subItem => subItem.Text))).ToArray();
+                string[] before = listView.Items.Select(item => string.Join("|", item.SubItems.Select(subItem => subItem.Text))).ToArray();
 
                 ClickCell(listView, lamp, 0);
                 Assert.Equal(new[] { lamp }, listView.SelectedItems);
@@ -182,7 +182,7 @@ namespace ComponentOwl.Samples.Tests {
                     Thread.Sleep(20);
                 }
                 Assert.Null(Editor<Control>(listView));
-                Assert.Equal(before, listView.Select(item => string.Join("|", item.SubItems.Select(subItem => subItem.Text))).ToArray());
+                Assert.Equal(before, listView.Items.Select(item => string.Join("|", item.SubItems.Select(subItem => subItem.Text))).ToArray());
             }
         }
     }

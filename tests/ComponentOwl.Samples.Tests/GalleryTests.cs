@@ -18,7 +18,10 @@ namespace ComponentOwl.Samples.Tests {
         }
 
         private static string ItemTexts(BetterListView.BetterListView listView) {
-            return string.Join("|", listView.Select(item => item.Text));
+            var texts = new List<string>();
+            foreach (BetterListViewItem item in listView)
+                texts.Add(item.Text);
+            return string.Join("|", texts);
         }
 
         [Fact]

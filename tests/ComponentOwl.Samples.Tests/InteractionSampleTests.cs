@@ -1,10 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
-using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using ComponentOwl.BetterListView;
 using ComponentOwl.BetterListView.Samples.CSharp;
@@ -27,15 +25,6 @@ namespace ComponentOwl.Samples.Tests {
 
         private static void ClickExpandButton(BetterListView.BetterListView listView, BetterListViewItem item) {
             UserInput.Click(listView, UserInput.Middle(item.Bounds.BoundsExpandButton));
-        }
-
-        // The list view as it paints itself.
-        private static Bitmap Paint(BetterListView.BetterListView listView) {
-            var bitmap = new Bitmap(listView.Width, listView.Height, PixelFormat.Format32bppArgb);
-            using (Graphics graphics = Graphics.FromImage(bitmap)) {
-                typeof(Control).GetMethod("OnPaint", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(listView, new object[] { new PaintEventArgs(graphics, listView.ClientRectangle) });
-            }
-            return bitmap;
         }
 
         // Left and right end of the dark (text) pixels within a rectangle of the painted list.
@@ -66,7 +55,7 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Equal(ContentAlignment.BottomRight, listView.BackgroundImageAlignment);
                 Assert.Equal(64, listView.BackgroundImageOpacity);
                 Point empty = new Point(250, 250);
-                using (Bitmap bitmap = Paint(listView)) {
+                using (Bitmap bitmap = SampleHost.Paint(listView)) {
                     Assert.Equal(SystemColors.Window.ToArgb(), bitmap.GetPixel(empty.X, empty.Y).ToArgb());
                     Color faint = bitmap.GetPixel(listView.Width - 20, listView.Height - 20);
                     Assert.InRange(faint.R, 225, 254);
@@ -76,14 +65,14 @@ namespace ComponentOwl.Samples.Tests {
                 SampleHost.Named<TrackBar>(options, "trackBarOpacity").Value = 255;
                 Assert.Equal(ContentAlignment.TopLeft, listView.BackgroundImageAlignment);
                 Assert.Equal(255, listView.BackgroundImageOpacity);
-                using (Bitmap bitmap = Paint(listView)) {
+                using (Bitmap bitmap = SampleHost.Paint(listView)) {
                     Assert.Equal(Color.FromArgb(224, 224, 224).ToArgb(), bitmap.GetPixel(empty.X, empty.Y).ToArgb());
                     Assert.Equal(SystemColors.Window.ToArgb(), bitmap.GetPixel(listView.Width - 20, listView.Height - 20).ToArgb());
                 }
 
                 SampleHost.Named<ComboBox>(options, "comboBoxLayout").SelectedIndex = (int) ImageLayout.Stretch;
                 Assert.Equal(ImageLayout.Stretch, listView.BackgroundImageLayout);
-                using (Bitmap bitmap = Paint(listView))
+                using (Bitmap bitmap = SampleHost.Paint(listView))
                     Assert.Equal(Color.FromArgb(224, 224, 224).ToArgb(), bitmap.GetPixel(listView.Width - 20, listView.Height - 20).ToArgb());
             }
         }
@@ -101,7 +90,12 @@ namespace ComponentOwl.Samples.Tests {
 
                 var changes = new List<string>();
                 listView.ItemChecked += (sender, e) => changes.Add(e.Item.Text + ":" + e.NewCheckState);
-                listView.CheckedItemsChanged += (sender, e) => changes.Add(string.Join(",", e.OldCheckStates) + "->" + e.NewCheckState);
+                listView.CheckedItemsChanged += (sender, e) => {
+                    var oldStates = new List<CheckState>();
+                    foreach (CheckState state in e.OldCheckStates)
+                        oldStates.Add(state);
+                    changes.Add(string.Join(",", oldStates) + "->" + e.NewCheckState);
+                };
 
                 // A click on the box: unchecked, checked, indeterminate, unchecked; a click on the text changes nothing.
                 for (int i = 0; i < 3; i++)
@@ -184,7 +178,7 @@ namespace ComponentOwl.Samples.Tests {
             using (SampleHost.Show(sample, 560, 400)) {
                 BetterListViewGroup textGroup = listView.Groups[1];
                 BetterListViewItem topLeft = textGroup.Items[0], middleCenter = textGroup.Items[1], bottomRight = textGroup.Items[2];
-                using (Bitmap bitmap = Paint(listView)) {
+                using (Bitmap bitmap = SampleHost.Paint(listView)) {
                     foreach (BetterListViewItem item in new[] { topLeft, middleCenter, bottomRight }) {
                         Rectangle text = item.Bounds.SubItemBounds[0].BoundsTextArea;
                         Tuple<int, int> ink = InkSpan(bitmap, text);
@@ -239,12 +233,12 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Empty(listView.SelectedItems);
                 Func<Bitmap, int> royalBlue = bitmap => Enumerable.Range(0, bitmap.Width).Sum(x => Enumerable.Range(0, bitmap.Height)
                     .Count(y => bitmap.GetPixel(x, y).ToArgb() == Color.RoyalBlue.ToArgb()));
-                using (Bitmap bitmap = Paint(listView)) {
+                using (Bitmap bitmap = SampleHost.Paint(listView)) {
                     Assert.True(royalBlue(bitmap) > 100);
                     Assert.Equal(Color.White.ToArgb(), bitmap.GetPixel(5, 5).ToArgb());
                 }
                 listView.Items.Add("an item");
-                using (Bitmap bitmap = Paint(listView))
+                using (Bitmap bitmap = SampleHost.Paint(listView))
                     Assert.Equal(0, royalBlue(bitmap));
             }
         }
@@ -370,7 +364,7 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Null(visibleOne.Bounds);
                 Assert.Equal(listView.Groups[0].Items[2], listView.GetItemAt(where));
                 Assert.Equal(false, drawnOne.Tag);
-                using (Bitmap bitmap = Paint(listView)) {
+                using (Bitmap bitmap = SampleHost.Paint(listView)) {
                     Rectangle image = drawnOne.Bounds.SubItemBounds[0].BoundsImage;
                     Assert.Equal(SystemColors.Window.ToArgb(), bitmap.GetPixel(image.Left + image.Width / 2, image.Top + image.Height / 2).ToArgb());
                 }
@@ -560,7 +554,7 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.True(listView.Items[0].Bounds.BoundsOuter.Top < itemsTop);
 
                 // Both wrapping rows show two lines: without wrapping the text's own lines, with wrapping the first one wrapped.
-                using (Bitmap bitmap = Paint(listView)) {
+                using (Bitmap bitmap = SampleHost.Paint(listView)) {
                     Func<BetterListViewItem, int, bool> inked = (item, line) => {
                         Rectangle text = item.Bounds.SubItemBounds[1].BoundsText;
                         int half = text.Height / 2;

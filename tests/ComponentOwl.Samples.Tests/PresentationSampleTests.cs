@@ -128,8 +128,9 @@ namespace ComponentOwl.Samples.Tests {
             var listView = (BetterListView.BetterListView) sample.Component;
             using (ShowSample(sample)) {
                 TreeView tree = GalleryTests.Find<TreeView>(sample.ContentControl).Single();
-                List<TreeNode> groupNodes = tree.Nodes[0].Nodes.Cast<TreeNode>().Where(node => listView.Groups.Any(group => group.Header == node.Text)).ToList();
-                Assert.Equal(listView.Groups.Select(group => group.Header), groupNodes.Select(node => node.Text));
+                List<string> headers = Enumerable.Range(0, listView.Groups.Count).Select(group => listView.Groups[group].Header).ToList();
+                List<TreeNode> groupNodes = tree.Nodes[0].Nodes.Cast<TreeNode>().Where(node => headers.Contains(node.Text)).ToList();
+                Assert.Equal(headers, groupNodes.Select(node => node.Text));
                 for (int group = 0; group < groupNodes.Count; group++) {
                     Assert.Equal(listView.Groups[group].Items.Select(item => item.Text), groupNodes[group].Nodes.Cast<TreeNode>().Select(node => node.Text));
                 }

@@ -1,6 +1,8 @@
 using System;
 using System.Drawing;
+using System.Drawing.Imaging;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 
 namespace ComponentOwl.Samples.Tests {
@@ -25,6 +27,15 @@ namespace ComponentOwl.Samples.Tests {
 
         public static T Named<T>(Control parent, string name) where T : Control {
             return GalleryTests.Find<T>(parent).Single(control => control.Name == name);
+        }
+
+        // The control as it paints itself.
+        public static Bitmap Paint(Control control) {
+            var bitmap = new Bitmap(control.Width, control.Height, PixelFormat.Format32bppArgb);
+            using (Graphics graphics = Graphics.FromImage(bitmap)) {
+                typeof(Control).GetMethod("OnPaint", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(control, new object[] { new PaintEventArgs(graphics, control.ClientRectangle) });
+            }
+            return bitmap;
         }
     }
 }

@@ -8,20 +8,6 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
   ''' </summary>
   Public Class DragTests
 
-    Private Shared Function ShowSample(ByVal listView As Control, ByVal size As Size) As Form
-      Dim form As New Form()
-      form.ClientSize = size
-      listView.Bounds = New Rectangle(Point.Empty, size)
-      form.Controls.Add(listView)
-      form.Show()
-      Application.DoEvents()
-      Return form
-    End Function
-
-    Private Shared Function Texts(ByVal items As IEnumerable(Of BetterListViewItem)) As String()
-      Return items.Select(Function(item) item.Text).ToArray()
-    End Function
-
     ''' <summary>
     '''  A child item dragged below a top-level item becomes a top-level item there, in that item's group.
     ''' </summary>
@@ -33,7 +19,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
     Private Shared Sub ReorderItems()
       Dim sample As New ItemReorderSampleControl()
       Dim listView = CType(sample.Component, BetterListView)
-      Using ShowSample(listView, New Size(400, 500))
+      Using ShowSample(sample, New Size(400, 500))
         Dim kilo = listView.Items(3).ChildItems(1)
         Dim mike = kilo.ChildItems(0)
         Dim echo = listView.Items(4)
@@ -58,20 +44,21 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
     Private Shared Sub ReorderColumns()
       Dim sample As New ColumnReorderSampleControl()
       Dim listView = CType(sample.Component, BetterListView)
-      Using ShowSample(listView, sample.Size)
+      Using ShowSample(sample, sample.Size)
         Dim reordered As New List(Of String)()
+        Dim columnTexts = Function() Enumerable.Range(0, listView.Columns.Count).Select(Function(column) listView.Columns(column).Text).ToArray()
         AddHandler listView.ColumnReordered, Sub(sender As Object, e As BetterListViewColumnReorderedEventArgs) reordered.Add(listView.Columns(0).Text)
         ' The headers lie side by side from the border (1 px) at the top; Title is the third one.
         Dim title As New Point(1 + 128 + 64 + 64, 8)
         Drag(listView, title, New Point(6, 8))
-        Assert.Equal(New String() {"Title", "Artist", "Track", "Duration", "Album Name"}, listView.Columns.Select(Function(column) column.Text).ToArray())
+        Assert.Equal(New String() {"Title", "Artist", "Track", "Duration", "Album Name"}, columnTexts())
         Assert.Equal(New String() {"See The Sun", "Dido", "11", "10:37", "Life for Rent"}, listView.Items(0).SubItems.Select(Function(subItem) subItem.Text).ToArray())
         Assert.Equal(New String() {"Title"}, reordered.ToArray())
 
         AddHandler listView.ColumnReorder, Sub(sender As Object, e As BetterListViewColumnReorderEventArgs) e.Cancel = True
         Dim track As New Point(1 + 128 + 128 + 32, 8)
         Drag(listView, track, New Point(6, 8))
-        Assert.Equal(New String() {"Title", "Artist", "Track", "Duration", "Album Name"}, listView.Columns.Select(Function(column) column.Text).ToArray())
+        Assert.Equal(New String() {"Title", "Artist", "Track", "Duration", "Album Name"}, columnTexts())
         Assert.Equal(1, reordered.Count)
       End Using
     End Sub

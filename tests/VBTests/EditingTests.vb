@@ -1,6 +1,4 @@
 Imports System.Drawing
-Imports System.Linq
-Imports ComponentOwl.Samples
 Imports Xunit
 
 Namespace ComponentOwl.BetterListView.Samples.VB.Tests
@@ -10,17 +8,6 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
   '''  gallery shows it.
   ''' </summary>
   Public Class EditingTests
-
-    Private Shared Function ShowSample(ByVal sample As SampleControl) As Form
-      Dim form As New Form()
-      form.ClientSize = sample.Size
-      Dim content As Control = If(sample.ContentControl, sample.Component)
-      content.Bounds = New Rectangle(Point.Empty, sample.Size)
-      form.Controls.Add(content)
-      form.Show()
-      Application.DoEvents()
-      Return form
-    End Function
 
     ''' <summary>
     '''  The editor the list shows (none: Nothing); the scroll bar is no editor.
@@ -45,7 +32,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
     Private Shared Sub EditPlayer()
       Dim sample As New LabelEditSampleControl()
       Dim listView = CType(sample.Component, BetterListView)
-      Using ShowSample(sample)
+      Using ShowSample(sample, sample.Size)
         Dim player As BetterListViewItem = listView.Items(1)
 
         ClickCell(listView, player, 0)
@@ -88,7 +75,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
     Private Shared Sub EditOrigin()
       Dim sample As New EmbeddedControlSampleControl()
       Dim listView = CType(sample.Component, BetterListView)
-      Using ShowSample(sample)
+      Using ShowSample(sample, sample.Size)
         Dim yunnan As BetterListViewItem = listView.Items(5)
         Dim harvested As String = yunnan.SubItems(3).Text
 

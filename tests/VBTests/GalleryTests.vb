@@ -1,4 +1,3 @@
-Imports System.Collections.Generic
 Imports ComponentOwl.Samples
 Imports Xunit
 

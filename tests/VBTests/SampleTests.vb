@@ -1,7 +1,5 @@
-Imports System.Collections.Generic
 Imports System.Drawing
 Imports System.IO
-Imports System.Linq
 Imports System.Reflection
 Imports ComponentOwl.Samples
 Imports Xunit
@@ -15,23 +13,6 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
   Public Class SampleTests
 
 #Region "Helpers"
-
-    ''' <summary>
-    '''  The sample's content (else its list view) at the given size, its options panel beside it, in a form on the screen.
-    ''' </summary>
-    Private Shared Function ShowSample(ByVal sample As SampleControl, ByVal size As Size) As Form
-      Dim form As New Form() With {.ClientSize = New Size(size.Width + 280, size.Height), .StartPosition = FormStartPosition.Manual, .Location = Point.Empty}
-      Dim content As Control = If(sample.ContentControl, sample.Component)
-      content.Bounds = New Rectangle(Point.Empty, size)
-      form.Controls.Add(content)
-      If sample.OptionsControl IsNot Nothing Then
-        sample.OptionsControl.Location = New Point(size.Width + 8, 0)
-        form.Controls.Add(sample.OptionsControl)
-      End If
-      form.Show()
-      Application.DoEvents()
-      Return form
-    End Function
 
     ''' <summary>
     '''  The control of that name anywhere below the parent.
@@ -81,10 +62,6 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
         Next
       Next
       Return count
-    End Function
-
-    Private Shared Function Texts(ByVal items As IEnumerable(Of BetterListViewItem)) As String()
-      Return items.Select(Function(item) item.Text).ToArray()
     End Function
 
     ''' <summary>

@@ -2,12 +2,13 @@ Imports System.Drawing
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
+Imports ComponentOwl.Samples
 
 Namespace ComponentOwl.BetterListView.Samples.VB.Tests
 
   ''' <summary>
   '''  Sends a user's mouse and keyboard input to a control through its own On... handlers, as Windows Forms does,
-  '''  and runs a test body on a single-threaded apartment thread.
+  '''  shows a sample in a form and runs a test body on a single-threaded apartment thread.
   ''' </summary>
   Friend Module UserInput
 
@@ -61,6 +62,27 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
 
     Public Function Middle(ByVal rectangle As Rectangle) As Point
       Return New Point(rectangle.Left + rectangle.Width \ 2, rectangle.Top + rectangle.Height \ 2)
+    End Function
+
+    ''' <summary>
+    '''  The sample's content (else its list view) at the given size, its options panel beside it, in a form on the screen.
+    ''' </summary>
+    Public Function ShowSample(ByVal sample As SampleControl, ByVal size As Size) As Form
+      Dim form As New Form() With {.ClientSize = New Size(size.Width + 280, size.Height), .StartPosition = FormStartPosition.Manual, .Location = Point.Empty}
+      Dim content As Control = If(sample.ContentControl, sample.Component)
+      content.Bounds = New Rectangle(Point.Empty, size)
+      form.Controls.Add(content)
+      If sample.OptionsControl IsNot Nothing Then
+        sample.OptionsControl.Location = New Point(size.Width + 8, 0)
+        form.Controls.Add(sample.OptionsControl)
+      End If
+      form.Show()
+      Application.DoEvents()
+      Return form
+    End Function
+
+    Public Function Texts(ByVal items As IEnumerable(Of BetterListViewItem)) As String()
+      Return items.Select(Function(item) item.Text).ToArray()
     End Function
 
     ''' <summary>
