@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.Diagnostics;
 using System.Drawing;
 using System.Linq;
@@ -30,7 +31,11 @@ namespace ComponentOwl.Samples {
             panelContent = new Panel { Dock = DockStyle.Fill, Padding = new Padding(8) };
             panelOptions = new Panel { Dock = DockStyle.Right, Padding = new Padding(8), Visible = false };
             LinkLabel linkLabel = new LinkLabel { Dock = DockStyle.Bottom, Height = 28, Text = attribute.LinkCaption };
-            linkLabel.LinkClicked += (sender, e) => Process.Start(attribute.Url);
+            linkLabel.LinkClicked += (sender, e) => {
+                try { Process.Start(attribute.Url); }
+                // Where no browser can be started, the address is shown instead.
+                catch (Win32Exception) { MessageBox.Show(this, attribute.Url, attribute.LinkCaption); }
+            };
 
             Controls.Add(panelContent);
             Controls.Add(panelOptions);
@@ -60,7 +65,6 @@ namespace ComponentOwl.Samples {
                 foreach (var sample in group.OrderBy(sample => sample.Attribute.Name, StringComparer.Ordinal)) {
                     TreeNode node = nodes.Add(sample.Attribute.Name);
                     node.Tag = sample.Type;
-                    node.ToolTipText = sample.Attribute.Hint;
                     if (defaultNode == null || (sample.Attribute.Options & SampleOptions.DefaultSample) != 0)
                         defaultNode = node;
                 }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using ComponentOwl.BetterListView;
@@ -54,6 +55,14 @@ namespace ComponentOwl.Samples.Tests {
                         Assert.Null(previous.FindForm());
                     previous = shown.First();
                 }
+
+                // Where no browser starts, a click on the link shows the address (closed here) and the gallery stays open.
+                using (var timer = new Timer { Interval = 100 }) {
+                    timer.Tick += delegate { Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.Close()); };
+                    timer.Start();
+                    UserInput.Click(Find<LinkLabel>(form).Single(), new Point(10, 10));
+                }
+                Assert.True(form.Visible);
             }
         }
     }

@@ -365,6 +365,14 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
               Assert.Equal(BetterListViewView.List, files.View)
               Click(Named(Of RadioButton)(sample.ContentControl, "radioButtonViewDetails"), New Point(5, 5))
               Assert.Equal(BetterListViewView.Details, files.View)
+
+              ' A folder opened below a desktop folder (the home folder, which holds the test runner's .nuget) shows
+              ' in the tree: the home folder expands.
+              Key(folders, Keys.Home)
+              Dim home = folders.Items(0).ChildItems.Cast(Of FolderListViewItem)().Single(Function(item) item.FullPath = Environment.GetFolderPath(Environment.SpecialFolder.Personal))
+              Click(folders, TextMiddle(home))
+              DoubleClick(files, TextMiddle(files.Items.Cast(Of BetterListViewItem)().Single(Function(item) item.Text = ".nuget")))
+              Assert.True(home.IsExpanded)
             End Using
           Finally
             Directory.Delete(root, True)
@@ -387,6 +395,10 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
             DoubleClick(listView, TextMiddle(racquet))
             Assert.True(racquet.IsExpanded)
             Assert.True(TextOf(racquet).Width < collapsedWidth - 50)
+            ' A child holds no items: a double-click on it adds no hint.
+            Dim childWidth As Integer = TextOf(racquet.ChildItems(0)).Width
+            DoubleClick(listView, TextMiddle(racquet.ChildItems(0)))
+            Assert.Equal(childWidth, TextOf(racquet.ChildItems(0)).Width)
 
             ' Without formatting the texts are the plain ones: "0" for the products.
             Dim stoveWidth As Integer = TextOf(stove).Width
@@ -539,6 +551,8 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
             Dim wrapping = listView.Groups(1).Items(0)
             Assert.Equal(2 * lineHeight, TextOf(wrapping, 1).Height)
             Assert.True(TextOf(wrapping, 2).Height > 2 * lineHeight)
+            ' The poem shows all its 11 lines.
+            Assert.True(TextOf(listView.Groups(0).Items(0)).Height > 10 * lineHeight)
           End Using
         End Sub)
     End Sub
@@ -569,6 +583,9 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
             Assert.Equal(New String() {"Scandinavian Airlines #505"}, Texts(listView.SelectedItems))
             Key(listView, Keys.Up)
             Assert.Equal(New BetterListViewItem() {brussels}, listView.SelectedItems.ToArray())
+            ' So narrow that the separator bar (16 px in on each side) has no width, the list still paints.
+            listView.Width -= listView.Items(1).Bounds.BoundsOuter.Width - 4 * 8
+            Paint(listView).Dispose()
           End Using
         End Sub)
     End Sub
@@ -629,6 +646,19 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
             Key(listView, Keys.End)
             Assert.Equal(New String() {"walk-06"}, Texts(listView.SelectedItems))
             Assert.True(listView.SelectedItems(0).Bounds.BoundsOuter.Bottom <= listView.ClientSize.Height)
+
+            ' Ctrl+wheel down is one step smaller: 96 px, so the text moves up by 32. Control.ModifierKeys reads Mono's X11
+            ' key state table.
+            Dim textOffset As Integer = TextOf(first).Top - first.Bounds.BoundsOuter.Top
+            Dim keyboard As Object = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+            Dim keyStates = CType(keyboard.GetType().GetField("key_state_table", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(keyboard), Byte())
+            keyStates(Keys.ControlKey) = &H80
+            Try
+              GetType(Control).GetMethod("OnMouseWheel", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(listView, New Object() {New MouseEventArgs(MouseButtons.None, 0, 10, 10, -120)})
+            Finally
+              keyStates(Keys.ControlKey) = 0
+            End Try
+            Assert.Equal(textOffset - 32, TextOf(first).Top - first.Bounds.BoundsOuter.Top)
           End Using
         End Sub)
     End Sub

@@ -487,6 +487,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 							If item.ChildItems.Count = 0 Then
 								Me.AddDirectories(item)
 							End If
+							item.IsExpanded = True
 							info = item.ChildItems
 							' Keeps only the part below the matched item. For example, the item's
 							' path plus "\a\b" leaves "\a\b", which splits into "a" and "b".

@@ -130,7 +130,7 @@ Friend NotInheritable Class ItemFormatSampleControl
             Case 0
                 ' The suffix depends on the expand state. This is why the expand and collapse
                 ' handlers refresh the text.
-                If Not eventArgs.Item.IsExpanded Then
+                If Not eventArgs.Item.IsExpanded AndAlso eventArgs.Item.ChildItems.Count > 0 Then
                     eventArgs.NewText = String.Format("{0} (double-click to expand)", eventArgs.CurrentText)
                 End If
 

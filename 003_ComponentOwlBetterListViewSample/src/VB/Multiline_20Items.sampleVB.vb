@@ -57,7 +57,8 @@ Namespace ComponentOwl.BetterListView.Samples.VB
                     "And would suffice." + Environment.NewLine +
                     Environment.NewLine +
                     "-- Robert Frost") With {.AlignHorizontal = TextAlignmentHorizontal.Center,
-                                             .Font = New Font(DefaultFont.FontFamily.Name, DefaultFont.Size, FontStyle.Italic)}})
+                                             .Font = New Font(DefaultFont.FontFamily.Name, DefaultFont.Size, FontStyle.Italic),
+                                             .MaximumTextLines = MaximumTextLines}})
 
             Dim groupMultilineDetails As New BetterListViewGroup("Text wrapping methods")
             groupMultilineDetails.Items.AddRange( _

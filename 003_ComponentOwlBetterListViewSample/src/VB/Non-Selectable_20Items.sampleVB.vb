@@ -107,7 +107,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
         ''' </summary>
         Private Sub BetterListViewDrawItem(sender As Object, eventArgs As BetterListViewDrawItemEventArgs)
             If eventArgs.Item.Tag IsNot Nothing Then
-                If eventArgs.ItemBounds.BoundsOuter.Width < 2 Then
+                If eventArgs.ItemBounds.BoundsOuter.Width - 4 * 8 < 2 Then
                     Return
                 End If
                 ' Insets 16 px on each side and centres a 2 px bar vertically. Here - binds
