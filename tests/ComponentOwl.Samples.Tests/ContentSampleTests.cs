@@ -72,11 +72,21 @@ namespace ComponentOwl.Samples.Tests {
                 var array = (string[]) listView.DataSource;
                 Assert.Equal(array, listView.Items.Select(item => item.Text));
                 Assert.Equal(new[] { "Amoeba", "6" }, Row(listView.Items[0]));
+                // An edit through the list re-reads its row: the length follows, and sorting by the text puts it last.
+                ((CurrencyManager) listView.BindingContext[array]).Position = 1;
+                Edit(listView, listView.BeginEdit, "Kiwifruit");
+                Assert.Equal(new[] { "Kiwifruit", "9" }, Row(listView.Items[1]));
+                UserInput.Click(listView, UserInput.Middle(listView.GetBounds(listView.Columns[0]).BoundsOuter));
+                Assert.Equal(new[] { "Amoeba", "Center", "Data", "Elephant", "Fast", "Gender", "Kiwifruit" }, listView.Items.Select(item => item.Text));
 
                 source("DataTable").Checked = true;
                 var table = (DataTable) listView.DataSource;
                 Assert.Equal(table.Rows.Count, listView.Items.Count);
                 Assert.Equal(new[] { "Sales Representative", "Anna Kowalska", "Baltic Trading Co.", "Poland" }, Row(listView.Items[0]));
+                // An edit of the first row, whose edit the currency manager still holds open: the sort sees the new text.
+                Edit(listView, listView.BeginEdit, "Accountant");
+                UserInput.Click(listView, UserInput.Middle(listView.GetBounds(listView.Columns[0]).BoundsOuter));
+                Assert.Equal("Accountant", listView.Items[0].Text);
 
                 source("DataView").Checked = true;
                 var view = (DataView) listView.DataSource;
@@ -100,6 +110,10 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Empty(dialogs);
                 Assert.Equal("16:10", view[2]["AspectRatioDisplay"]);
                 Assert.Equal("16:10", grid.Rows[2].Cells["AspectRatioDisplay"].Value);
+
+                // Bound columns: the enum column shows the enum's names, as the grid does.
+                GalleryTests.Find<ComboBox>(sample.OptionsControl).Single().SelectedIndex = 1;
+                Assert.Equal(new[] { "XGA", "eXtended Graphics Array", "Ratio4_3", "5.64", "4:3" }, Row(listView.Items[0]));
             }
         }
 
