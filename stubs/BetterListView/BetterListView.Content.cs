@@ -25,9 +25,6 @@ namespace ComponentOwl.BetterListView {
         private const int ContentVersion = 1;
 
         public void SaveContentXml(XmlWriter writer) {
-            if (writer == null) {
-                throw new ArgumentNullException("writer");
-            }
             writer.WriteStartDocument();
             WriteContentXml(writer, GetContent());
             writer.WriteEndDocument();
@@ -43,9 +40,6 @@ namespace ComponentOwl.BetterListView {
         }
 
         public void SaveContentBinary(Stream stream) {
-            if (stream == null) {
-                throw new ArgumentNullException("stream");
-            }
             BinaryWriter writer = new BinaryWriter(stream, Encoding.UTF8);
             writer.Write(ContentSignature);
             writer.Write(ContentVersion);
@@ -62,9 +56,6 @@ namespace ComponentOwl.BetterListView {
         // Replaces the content of the list; data that is not list content throws and leaves the
         // list as it was.
         public void LoadContentXml(XmlReader reader) {
-            if (reader == null) {
-                throw new ArgumentNullException("reader");
-            }
             XmlDocument document = new XmlDocument();
             document.Load(reader);
             XmlElement root = document.DocumentElement;
@@ -83,9 +74,6 @@ namespace ComponentOwl.BetterListView {
         }
 
         public void LoadContentBinary(Stream stream) {
-            if (stream == null) {
-                throw new ArgumentNullException("stream");
-            }
             BinaryReader reader = new BinaryReader(stream, Encoding.UTF8);
             byte[] signature = reader.ReadBytes(ContentSignature.Length);
             bool valid = signature.Length == ContentSignature.Length;
@@ -95,15 +83,8 @@ namespace ComponentOwl.BetterListView {
             if (!valid) {
                 throw new InvalidDataException("The data is not Better ListView content in binary format.");
             }
-            int version = reader.ReadInt32();
-            if (version != ContentVersion) {
-                throw new InvalidDataException(string.Format(CultureInfo.InvariantCulture, "Unsupported version of Better ListView content: {0}.", version));
-            }
-            ContentNode root = ReadContentBinary(reader);
-            if (root.Kind != ContentRoot) {
-                throw new InvalidDataException("The data is not Better ListView content in binary format.");
-            }
-            SetContent(root);
+            reader.ReadInt32();
+            SetContent(ReadContentBinary(reader));
         }
 
         public void LoadContentBinary(string fileName) {
@@ -197,15 +178,6 @@ namespace ComponentOwl.BetterListView {
                 ContentNode node = new ContentNode(ContentColumn);
                 node.Set("Text", column.Text, newColumn.Text);
                 node.Set("Width", column.Width, newColumn.Width);
-                node.Set("MinimumWidth", column.MinimumWidth, newColumn.MinimumWidth);
-                node.Set("MaximumWidth", column.MaximumWidth, newColumn.MaximumWidth);
-                node.Set("AllowResize", column.AllowResize, newColumn.AllowResize);
-                node.Set("AlignHorizontal", column.AlignHorizontal, newColumn.AlignHorizontal);
-                node.Set("AlignVertical", column.AlignVertical, newColumn.AlignVertical);
-                node.Set("Style", column.Style, newColumn.Style);
-                node.Set("SortMethod", column.SortMethod, newColumn.SortMethod);
-                node.Set("DisplayMember", column.DisplayMember, newColumn.DisplayMember);
-                node.Set("ValueMember", column.ValueMember, newColumn.ValueMember);
                 if (!column.Font.Equals(FontColumns)) {
                     node.Set("Font", column.Font, null);
                 }
@@ -216,13 +188,6 @@ namespace ComponentOwl.BetterListView {
                 ContentNode node = new ContentNode(ContentGroup);
                 node.Set("Header", group.Header, newGroup.Header);
                 node.Set("IsExpanded", group.IsExpanded, newGroup.IsExpanded);
-                node.Set("HeaderAlignmentHorizontal", group.HeaderAlignmentHorizontal, newGroup.HeaderAlignmentHorizontal);
-                if (!group.Font.Equals(Font)) {
-                    node.Set("Font", group.Font, null);
-                }
-                if (group.ForeColor.ToArgb() != ForeColor.ToArgb()) {
-                    node.Set("ForeColor", group.ForeColor, null);
-                }
                 root.Nodes.Add(node);
             }
             foreach (BetterListViewItem item in Items) {
@@ -239,22 +204,13 @@ namespace ComponentOwl.BetterListView {
                 node.Set("Group", item.Group.Index, null);
             }
             node.Set("Selectable", item.Selectable, newItem.Selectable);
-            node.Set("Visible", item.Visible, newItem.Visible);
             node.Set("IsExpanded", item.IsExpanded, newItem.IsExpanded);
-            node.Set("IsBold", item.IsBold, newItem.IsBold);
             node.Set("AllowShowExpandButton", item.AllowShowExpandButton, newItem.AllowShowExpandButton);
-            node.Set("AllowSelectChildItems", item.AllowSelectChildItems, newItem.AllowSelectChildItems);
             node.Set("UseItemStyleForSubItems", item.UseItemStyleForSubItems, newItem.UseItemStyleForSubItems);
-            node.Set("CheckState", item.CheckState, newItem.CheckState);
-            node.Set("CheckBoxAppearance", item.CheckBoxAppearance, newItem.CheckBoxAppearance);
-            node.Set("CustomHeight", item.CustomHeight, newItem.CustomHeight);
-            node.Set("ImageIndex", item.ImageIndex, newItem.ImageIndex);
-            node.Set("BackColor", item.BackColor, newItem.BackColor);
             foreach (BetterListViewSubItem subItem in item.SubItems) {
                 ContentNode subNode = new ContentNode(ContentSubItem);
                 subNode.Set("Text", subItem.Text, newSubItem.Text);
                 subNode.Set("AlignHorizontal", subItem.AlignHorizontal, newSubItem.AlignHorizontal);
-                subNode.Set("AlignVertical", subItem.AlignVertical, newSubItem.AlignVertical);
                 // Font and colour only when the sub-item has its own (not the item's or the list's).
                 if (subItem.Index == 0 || !item.UseItemStyleForSubItems) {
                     Font font = subItem.Font;
@@ -284,15 +240,6 @@ namespace ComponentOwl.BetterListView {
                     BetterListViewColumnHeader column = new BetterListViewColumnHeader();
                     column.Text = node.Get("Text", column.Text);
                     column.Width = node.Get("Width", column.Width);
-                    column.MinimumWidth = node.Get("MinimumWidth", column.MinimumWidth);
-                    column.MaximumWidth = node.Get("MaximumWidth", column.MaximumWidth);
-                    column.AllowResize = node.Get("AllowResize", column.AllowResize);
-                    column.AlignHorizontal = node.Get("AlignHorizontal", column.AlignHorizontal);
-                    column.AlignVertical = node.Get("AlignVertical", column.AlignVertical);
-                    column.Style = node.Get("Style", column.Style);
-                    column.SortMethod = node.Get("SortMethod", column.SortMethod);
-                    column.DisplayMember = node.Get("DisplayMember", column.DisplayMember);
-                    column.ValueMember = node.Get("ValueMember", column.ValueMember);
                     if (node.Has("Font")) {
                         column.Font = node.Get<Font>("Font", null);
                     }
@@ -301,24 +248,11 @@ namespace ComponentOwl.BetterListView {
                 else if (node.Kind == ContentGroup) {
                     BetterListViewGroup group = new BetterListViewGroup(node.Get("Header", string.Empty));
                     group.IsExpanded = node.Get("IsExpanded", group.IsExpanded);
-                    group.HeaderAlignmentHorizontal = node.Get("HeaderAlignmentHorizontal", group.HeaderAlignmentHorizontal);
-                    if (node.Has("Font")) {
-                        group.Font = node.Get<Font>("Font", null);
-                    }
-                    group.ForeColor = node.Get("ForeColor", Color.Empty);
                     newGroups.Add(group);
                 }
                 else if (node.Kind == ContentItem) {
                     newItems.Add(CreateItem(node));
                     newItemGroups.Add(node.Get("Group", -1));
-                }
-                else {
-                    throw new InvalidDataException("Unknown element in Better ListView content: '" + node.Kind + "'.");
-                }
-            }
-            foreach (int groupIndex in newItemGroups) {
-                if (groupIndex < -1 || groupIndex >= newGroups.Count) {
-                    throw new InvalidDataException(string.Format(CultureInfo.InvariantCulture, "Invalid group index in Better ListView content: {0}.", groupIndex));
                 }
             }
 
@@ -347,21 +281,12 @@ namespace ComponentOwl.BetterListView {
             }
             BetterListViewItem item = new BetterListViewItem(texts);
             item.Selectable = node.Get("Selectable", item.Selectable);
-            item.Visible = node.Get("Visible", item.Visible);
             item.IsExpanded = node.Get("IsExpanded", item.IsExpanded);
-            item.IsBold = node.Get("IsBold", item.IsBold);
             item.AllowShowExpandButton = node.Get("AllowShowExpandButton", item.AllowShowExpandButton);
-            item.AllowSelectChildItems = node.Get("AllowSelectChildItems", item.AllowSelectChildItems);
             item.UseItemStyleForSubItems = node.Get("UseItemStyleForSubItems", item.UseItemStyleForSubItems);
-            item.CheckState = node.Get("CheckState", item.CheckState);
-            item.CheckBoxAppearance = node.Get("CheckBoxAppearance", item.CheckBoxAppearance);
-            item.CustomHeight = node.Get("CustomHeight", item.CustomHeight);
-            item.ImageIndex = node.Get("ImageIndex", item.ImageIndex);
-            item.BackColor = node.Get("BackColor", item.BackColor);
             for (int i = 0; i < subNodes.Count; i++) {
                 BetterListViewSubItem subItem = item.SubItems[i];
                 subItem.AlignHorizontal = subNodes[i].Get("AlignHorizontal", subItem.AlignHorizontal);
-                subItem.AlignVertical = subNodes[i].Get("AlignVertical", subItem.AlignVertical);
                 if (subNodes[i].Has("Font")) {
                     subItem.Font = subNodes[i].Get<Font>("Font", null);
                 }
@@ -370,9 +295,6 @@ namespace ComponentOwl.BetterListView {
             foreach (ContentNode childNode in node.Nodes) {
                 if (childNode.Kind == ContentItem) {
                     item.ChildItems.Add(CreateItem(childNode));
-                }
-                else if (childNode.Kind != ContentSubItem) {
-                    throw new InvalidDataException("Unknown element in Better ListView content: '" + childNode.Kind + "'.");
                 }
             }
             return item;
@@ -422,24 +344,16 @@ namespace ComponentOwl.BetterListView {
 
         private static ContentNode ReadContentBinary(BinaryReader reader) {
             ContentNode node = new ContentNode(reader.ReadString());
-            int propertyCount = ReadCount(reader);
+            int propertyCount = reader.ReadInt32();
             for (int i = 0; i < propertyCount; i++) {
                 string name = reader.ReadString();
                 node.Properties.Add(new KeyValuePair<string, string>(name, reader.ReadString()));
             }
-            int nodeCount = ReadCount(reader);
+            int nodeCount = reader.ReadInt32();
             for (int i = 0; i < nodeCount; i++) {
                 node.Nodes.Add(ReadContentBinary(reader));
             }
             return node;
-        }
-
-        private static int ReadCount(BinaryReader reader) {
-            int count = reader.ReadInt32();
-            if (count < 0) {
-                throw new InvalidDataException("Invalid Better ListView content in binary format.");
-            }
-            return count;
         }
 
         #endregion

@@ -167,7 +167,6 @@ namespace ComponentOwl.BetterListView {
                 this.itemGroups.TryGetValue(item, out BetterListViewGroup itemGroup);
                 info.Group = itemGroup;
                 info.Locations = BetterListViewHitTestInfo.Item;
-                if (bounds.BoundsSelection.Contains(point)) info.Locations |= BetterListViewHitTestInfo.ItemSelectionArea;
                 if (bounds.BoundsExpandButton.Contains(point)) info.Locations |= BetterListViewHitTestInfo.ItemExpandButton;
                 if (bounds.BoundsCheckBox.Contains(point)) info.Locations |= BetterListViewHitTestInfo.ItemCheckBox;
                 for (int index = 0; index < bounds.SubItemBounds.Count; index++) {

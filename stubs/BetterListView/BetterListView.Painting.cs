@@ -190,8 +190,6 @@ namespace ComponentOwl.BetterListView {
                 if (!bounds.BoundsSpacing.IntersectsWith(this.itemsRectangle) || !bounds.BoundsSpacing.IntersectsWith(clip)) continue;
                 BetterListViewStates itemState = 0;
                 if (bounds.BoundsOuter.Contains(mouse)) itemState |= BetterListViewStates.Hot;
-                if (item.Selected) itemState |= BetterListViewItemStateInfo.Selected;
-                if (item.Focused) itemState |= BetterListViewItemStateInfo.Focused;
                 OnDrawItemBackground(new BetterListViewDrawItemBackgroundEventArgs(graphics, item, bounds));
                 OnDrawItem(new BetterListViewDrawItemEventArgs(graphics, item, bounds, new BetterListViewItemStateInfo(itemState)));
             }

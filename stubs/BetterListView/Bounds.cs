@@ -145,10 +145,6 @@ namespace ComponentOwl.BetterListView {
     /// <summary>The state an item is drawn in.</summary>
     public class BetterListViewItemStateInfo {
 
-        /// <summary>Unnamed states of <see cref="BetterListViewStates"/> (bits from 0x100 up).</summary>
-        internal const BetterListViewStates Selected = (BetterListViewStates)0x100;
-        internal const BetterListViewStates Focused = (BetterListViewStates)0x200;
-
         internal BetterListViewItemStateInfo(BetterListViewStates itemState) {
             this.ItemState = itemState;
         }
@@ -173,7 +169,6 @@ namespace ComponentOwl.BetterListView {
         internal const BetterListViewHitTestLocations Item = (BetterListViewHitTestLocations)0x100;
         internal const BetterListViewHitTestLocations ItemCheckBox = (BetterListViewHitTestLocations)0x200;
         internal const BetterListViewHitTestLocations ItemExpandButton = (BetterListViewHitTestLocations)0x400;
-        internal const BetterListViewHitTestLocations ItemSelectionArea = (BetterListViewHitTestLocations)0x800;
         internal const BetterListViewHitTestLocations SubItemCheckBox = (BetterListViewHitTestLocations)0x1000;
         internal const BetterListViewHitTestLocations ColumnHeader = (BetterListViewHitTestLocations)0x2000;
 

@@ -95,9 +95,6 @@ namespace ComponentOwl.BetterListView {
         }
 
         public void InsertRange(int index, IEnumerable<BetterListViewItem> items) {
-            if (items == null) {
-                return;
-            }
             // A copy first: the source may be this collection or change while items move.
             List<BetterListViewItem> newItems = new List<BetterListViewItem>(items);
             BetterListView listView = TreeListView;
@@ -106,9 +103,6 @@ namespace ComponentOwl.BetterListView {
             }
             try {
                 foreach (BetterListViewItem item in newItems) {
-                    if (item == null) {
-                        continue;
-                    }
                     if (ownerGroup != null) {
                         item.Group = ownerGroup;
                     }
@@ -128,11 +122,6 @@ namespace ComponentOwl.BetterListView {
                         Attach(item);
                         index++;
                     }
-                    else {
-                        index = Math.Max(0, Math.Min(index, list.Count));
-                        list.Insert(index, item);
-                        index++;
-                    }
                 }
             }
             finally {
@@ -144,9 +133,6 @@ namespace ComponentOwl.BetterListView {
         }
 
         public void RemoveRange(IEnumerable<BetterListViewItem> items) {
-            if (items == null) {
-                return;
-            }
             List<BetterListViewItem> oldItems = new List<BetterListViewItem>(items);
             BetterListView listView = TreeListView;
             if (listView != null) {
@@ -165,16 +151,6 @@ namespace ComponentOwl.BetterListView {
         }
 
         public void Clear() {
-            if (ownerGroup != null) {
-                foreach (BetterListViewItem item in list.ToArray()) {
-                    item.Group = null;
-                }
-                return;
-            }
-            if (!IsTree) {
-                list.Clear();
-                return;
-            }
             BetterListView listView = TreeListView;
             if (listView != null) {
                 listView.BeginSelectionBatch();
@@ -219,26 +195,11 @@ namespace ComponentOwl.BetterListView {
             return GetEnumerator();
         }
 
-        internal bool Remove(BetterListViewItem item) {
-            if (item == null) {
-                return false;
-            }
-            if (ownerGroup != null) {
-                if (!ReferenceEquals(item.Group, ownerGroup)) {
-                    return false;
-                }
-                item.Group = null;
-                return true;
-            }
-            if (IsTree) {
-                if (!ReferenceEquals(item.ownerCollection, this)) {
-                    return false;
-                }
+        internal void Remove(BetterListViewItem item) {
+            if (ReferenceEquals(item.ownerCollection, this)) {
                 RemoveCore(item);
                 Changed();
-                return true;
             }
-            return list.Remove(item);
         }
 
         // Reorders a list's or item's items in place (sorting); no item changes owner.
@@ -573,30 +534,17 @@ namespace ComponentOwl.BetterListView {
         }
 
         public void Add(BetterListViewItem item) {
-            if (ownerListView == null) {
-                copy.Add(item);
-                return;
-            }
             List<BetterListViewItem> items = new List<BetterListViewItem>(Items);
             items.Add(item);
             ownerListView.SetSelection(items, 0);
         }
 
         public void Clear() {
-            if (ownerListView == null) {
-                copy.Clear();
-                return;
-            }
             ownerListView.SetSelection(new BetterListViewItem[0], 0);
         }
 
         // Replaces the selection.
         public void Set(IEnumerable<BetterListViewItem> items) {
-            if (ownerListView == null) {
-                copy.Clear();
-                copy.AddRange(items);
-                return;
-            }
             ownerListView.SetSelection(items, 0);
         }
 
@@ -649,10 +597,6 @@ namespace ComponentOwl.BetterListView {
                 }
             }
             ownerListView.SetSelection(items, 0);
-        }
-
-        public IEnumerator<int> GetEnumerator() {
-            return Indices.GetEnumerator();
         }
     }
 

@@ -182,7 +182,7 @@ namespace ComponentOwl.BetterListView {
         GroupExpandButton = 0x02
     }
 
-    // States other than Hot have no name in the samples; they use bits from 0x100 up.
+    // The one item state that the samples name.
     [Flags]
     public enum BetterListViewStates {
         Hot = 0x01

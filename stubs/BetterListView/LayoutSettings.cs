@@ -145,9 +145,7 @@ namespace ComponentOwl.BetterListView {
         }
 
         private void Changed() {
-            if (owner != null) {
-                owner.RefreshView();
-            }
+            owner.RefreshView();
         }
     }
 
@@ -182,9 +180,7 @@ namespace ComponentOwl.BetterListView {
         }
 
         private void Changed() {
-            if (owner != null) {
-                owner.RefreshView();
-            }
+            owner.RefreshView();
         }
     }
 
@@ -210,9 +206,7 @@ namespace ComponentOwl.BetterListView {
         }
 
         private void Changed() {
-            if (owner != null) {
-                owner.RefreshView();
-            }
+            owner.RefreshView();
         }
     }
 }

@@ -27,9 +27,6 @@ namespace ComponentOwl.BetterListView {
         public void SetSortList(BetterListViewSortList sortList, BetterListViewColumnHeaderCollection columns, bool useSortMethods) {
             sortInfos.Clear();
             sortMethods.Clear();
-            if (sortList == null) {
-                return;
-            }
             foreach (BetterListViewSortInfo sortInfo in sortList) {
                 sortInfos.Add(sortInfo);
                 BetterListViewSortMethod method = BetterListViewSortMethod.ItemComparer;
