@@ -214,7 +214,7 @@ namespace ComponentOwl.BetterListView {
                 // Font and colour only when the sub-item has its own (not the item's or the list's).
                 if (subItem.Index == 0 || !item.UseItemStyleForSubItems) {
                     Font font = subItem.Font;
-                    if (!font.Equals(FontItems) && !(subItem.Index == 0 && item.IsBold && font.Equals(item.GetBoldFont(FontItems)))) {
+                    if (!font.Equals(FontItems)) {
                         subNode.Set("Font", font, null);
                     }
                     if (subItem.ForeColor.ToArgb() != ForeColor.ToArgb()) {

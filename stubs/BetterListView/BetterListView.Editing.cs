@@ -18,7 +18,6 @@ namespace ComponentOwl.BetterListView {
         private IBetterListViewEmbeddedControl editor;
         private BetterListViewSubItem editedSubItem;
         private Point editorOffset;                         // editor location less its cell's
-        private ScrollBar editorScrollBar;                  // the scroll bar the editor follows
         private int focusedColumn;                          // the cell of the focused item that F2 edits: the last one clicked
         private BetterListViewSubItem clickEditSubItem;     // mouse down on a cell that the click may edit
         private Point clickEditLocation;
@@ -168,7 +167,7 @@ namespace ComponentOwl.BetterListView {
             if (itemBounds == null) {
                 return false;
             }
-            EnsureVisible(itemBounds.BoundsOuter);
+            EnsureVisible(subItem.Index < itemBounds.SubItemBounds.Count ? itemBounds.SubItemBounds[subItem.Index].BoundsOuter : itemBounds.BoundsOuter);
             Rectangle boundsCell = CellBounds(subItem);
             Rectangle boundsText = Rectangle.Empty;
             if (subItem.Index < itemBounds.SubItemBounds.Count) {
@@ -213,10 +212,6 @@ namespace ComponentOwl.BetterListView {
             newEditor.RequestAccept += EditorRequestAccept;
             newEditor.RequestCancel += EditorRequestCancel;
             HookEditorKeys(control, true);
-            editorScrollBar = scrollBar;
-            if (editorScrollBar != null) {
-                editorScrollBar.ValueChanged += EditorFollowScroll;
-            }
             Controls.Add(control);
             control.BringToFront();
             control.Focus();
@@ -236,10 +231,6 @@ namespace ComponentOwl.BetterListView {
             currentEditor.RequestCancel -= EditorRequestCancel;
             Control control = (Control)currentEditor;
             HookEditorKeys(control, false);
-            if (editorScrollBar != null) {
-                editorScrollBar.ValueChanged -= EditorFollowScroll;
-                editorScrollBar = null;
-            }
             try {
                 if (accept) {
                     string label = currentEditor.LabelText;
@@ -371,12 +362,12 @@ namespace ComponentOwl.BetterListView {
         }
 
         // The editor moves with its cell; scrolled out of view, the edit is accepted.
-        private void EditorFollowScroll(object sender, EventArgs e) {
-            if (editor == null || scrollBarUpdating) {
+        private void EditorFollowScroll() {
+            if (editor == null) {
                 return;
             }
             Rectangle cell = CellBounds(editedSubItem);
-            if (cell.IsEmpty || cell.Top < itemsRectangle.Top || cell.Bottom > itemsRectangle.Bottom) {
+            if (cell.IsEmpty || cell.Top < itemsRectangle.Top || cell.Bottom > itemsRectangle.Bottom || cell.Right <= itemsRectangle.Left || cell.Left >= itemsRectangle.Right) {
                 EndEdit(true);
                 return;
             }

@@ -299,7 +299,7 @@ namespace ComponentOwl.BetterListView {
         }
 
         // PageUp/PageDown: the last (first) item wholly in view, or when the focus is there already,
-        // the farthest item one page further.
+        // the farthest item one page further (List view: along its columns, a page is the view's width).
         private void MovePage(bool down, bool shift, bool control) {
             List<Target> targets = GetTargets(false);
             if (targets.Count == 0) return;
@@ -308,13 +308,17 @@ namespace ComponentOwl.BetterListView {
                 MoveTo(targets[0], shift, control);
                 return;
             }
+            bool list = View == BetterListViewView.List;
+            Func<Rectangle, int> start = bounds => list ? bounds.Left : bounds.Top;
+            Func<Rectangle, int> end = bounds => list ? bounds.Right : bounds.Bottom;
             Rectangle view = this.itemsRectangle;
+            int page = list ? view.Width : view.Height;
             int step = down ? 1 : -1;
             int edge = index;
-            for (int i = index + step; i >= 0 && i < targets.Count && (down ? targets[i].Bounds.Bottom <= view.Bottom : targets[i].Bounds.Top >= view.Top); i += step) edge = i;
+            for (int i = index + step; i >= 0 && i < targets.Count && (down ? end(targets[i].Bounds) <= end(view) : start(targets[i].Bounds) >= start(view)); i += step) edge = i;
             if (edge == index) {
                 Rectangle current = targets[index].Bounds;
-                for (int i = index + step; i >= 0 && i < targets.Count && (down ? targets[i].Bounds.Bottom <= current.Bottom + view.Height : targets[i].Bounds.Top >= current.Top - view.Height); i += step) edge = i;
+                for (int i = index + step; i >= 0 && i < targets.Count && (down ? end(targets[i].Bounds) <= end(current) + page : start(targets[i].Bounds) >= start(current) - page); i += step) edge = i;
                 if (edge == index && index + step >= 0 && index + step < targets.Count) edge = index + step;
             }
             if (edge != index) MoveTo(targets[edge], shift, control);
@@ -390,15 +394,17 @@ namespace ComponentOwl.BetterListView {
             if (itemBounds != null) EnsureVisible(itemBounds.BoundsOuter);
         }
 
-        // Scrolls so that the rectangle (client coordinates) is within the item area.
+        // Scrolls the least that brings the rectangle (client coordinates) into the item area, along
+        // each axis where it is not already in view or covering it.
         private void EnsureVisible(Rectangle bounds) {
-            if (ScrollsHorizontally) {
-                if (bounds.Left < this.itemsRectangle.Left) SetScrollOffset(this.scrollOffset - (this.itemsRectangle.Left - bounds.Left));
-                else if (bounds.Right > this.itemsRectangle.Right) SetScrollOffset(this.scrollOffset + Math.Min(bounds.Right - this.itemsRectangle.Right, bounds.Left - this.itemsRectangle.Left));
-                return;
-            }
-            if (bounds.Top < this.itemsRectangle.Top) SetScrollOffset(this.scrollOffset - (this.itemsRectangle.Top - bounds.Top));
-            else if (bounds.Bottom > this.itemsRectangle.Bottom) SetScrollOffset(this.scrollOffset + Math.Min(bounds.Bottom - this.itemsRectangle.Bottom, bounds.Top - this.itemsRectangle.Top));
+            Rectangle view = this.itemsRectangle;
+            SetScrollOffset(new Point(this.scrollOffset.X + RevealDelta(bounds.Left, bounds.Right, view.Left, view.Right), this.scrollOffset.Y + RevealDelta(bounds.Top, bounds.Bottom, view.Top, view.Bottom)));
+        }
+
+        private static int RevealDelta(int start, int end, int viewStart, int viewEnd) {
+            if (start < viewStart && end < viewEnd) return start - viewStart;
+            if (end > viewEnd && start > viewStart) return Math.Min(end - viewEnd, start - viewStart);
+            return 0;
         }
 
         #endregion

@@ -1,6 +1,6 @@
 // Part of the stand-in for the list view library that the samples call: update batching, the
-// layout of every view (column headers, group headers, items), the scroll bar (horizontal in List
-// view, else vertical), and hit
+// layout of every view (column headers, group headers, items), the scroll bars (List view's
+// columns and Details view's header columns horizontally, rows and cells vertically), and hit
 // testing on the same layout that is painted.
 using System;
 using System.Collections.Generic;
@@ -28,11 +28,11 @@ namespace ComponentOwl.BetterListView {
         private bool optimizedInvalidation = true;
         private readonly BetterListViewInvalidationInfo invalidationInfo = new BetterListViewInvalidationInfo();
 
-        private ScrollBar scrollBar;
-        private bool scrollBarShown;
+        private HScrollBar horizontalScrollBar;
+        private VScrollBar verticalScrollBar;
         private bool scrollBarUpdating;
-        private int scrollOffset;
-        private int contentLength;     // along the scroll bar
+        private Point scrollOffset;    // how far the content is scrolled right and down
+        private Size contentSize;      // List view's columns or Details view's header columns wide, the rows and cells high
         private Rectangle innerRectangle;
         private Rectangle itemsRectangle;
         private int headerHeight;
@@ -202,100 +202,98 @@ namespace ComponentOwl.BetterListView {
 
         protected override void OnMouseWheel(MouseEventArgs e) {
             base.OnMouseWheel(e);
-            // Ctrl+wheel belongs to the samples (zoom); the plain wheel scrolls three lines.
+            // Ctrl+wheel belongs to the samples (zoom); the plain wheel scrolls three lines (List view: sideways).
             if (Control.ModifierKeys == Keys.Control) return;
             EnsureLayout();
-            if (!this.scrollBarShown) return;
-            int step = Math.Max(Font.Height + 4, 16) * SystemInformation.MouseWheelScrollLines;
-            SetScrollOffset(this.scrollOffset - Math.Sign(e.Delta) * step);
+            int step = Math.Sign(e.Delta) * Math.Max(Font.Height + 4, 16) * SystemInformation.MouseWheelScrollLines;
+            SetScrollOffset(View == BetterListViewView.List ? new Point(this.scrollOffset.X - step, 0) : new Point(this.scrollOffset.X, this.scrollOffset.Y - step));
         }
 
         private void EnsureLayout() {
             if (this.layoutDirty) PerformListLayout();
         }
 
-        // List view scrolls its columns horizontally, the other views their rows vertically.
-        private bool ScrollsHorizontally {
-            get { return View == BetterListViewView.List; }
-        }
-
-        // The length of the item area along the scroll bar.
-        private int ViewLength {
-            get { return ScrollsHorizontally ? this.itemsRectangle.Width : this.itemsRectangle.Height; }
-        }
-
-        private void SetScrollOffset(int value) {
-            int maximum = Math.Max(0, this.contentLength - ViewLength);
-            value = Math.Max(0, Math.Min(value, maximum));
+        private void SetScrollOffset(Point value) {
+            value = new Point(Math.Max(0, Math.Min(value.X, this.contentSize.Width - this.itemsRectangle.Width)), Math.Max(0, Math.Min(value.Y, this.contentSize.Height - this.itemsRectangle.Height)));
             if (value == this.scrollOffset) return;
-            OffsetLayout(this.scrollOffset - value);
+            OffsetLayout(this.scrollOffset.X - value.X, this.scrollOffset.Y - value.Y);
             this.scrollOffset = value;
-            if (this.scrollBar != null && this.scrollBar.Value != value) this.scrollBar.Value = value;
+            this.scrollBarUpdating = true;
+            if (this.horizontalScrollBar != null) this.horizontalScrollBar.Value = value.X;
+            if (this.verticalScrollBar != null) this.verticalScrollBar.Value = value.Y;
+            this.scrollBarUpdating = false;
             Invalidate();
+            EditorFollowScroll();
         }
 
         private void ScrollBarValueChanged(object sender, EventArgs e) {
-            if (!this.scrollBarUpdating) SetScrollOffset(this.scrollBar.Value);
+            if (this.scrollBarUpdating) return;
+            ScrollBar bar = (ScrollBar)sender;
+            SetScrollOffset(bar is HScrollBar ? new Point(bar.Value, this.scrollOffset.Y) : new Point(this.scrollOffset.X, bar.Value));
         }
 
-        // Moves the groups and items along the scroll bar.
-        private void OffsetLayout(int delta) {
-            int dx = ScrollsHorizontally ? delta : 0;
-            foreach (BetterListViewGroupBounds bounds in this.groupBounds.Values) bounds.Offset(dx, delta - dx);
-            foreach (BetterListViewItemBounds bounds in this.itemBounds.Values) bounds.Offset(dx, delta - dx);
+        // Moves the items, the groups (sideways only in List view, where they stand side by side)
+        // and the column headers (sideways only, not in List view).
+        private void OffsetLayout(int dx, int dy) {
+            bool list = View == BetterListViewView.List;
+            foreach (BetterListViewColumnHeaderBounds bounds in this.columnBounds.Values) bounds.Offset(list ? 0 : dx, 0);
+            foreach (BetterListViewGroupBounds bounds in this.groupBounds.Values) bounds.Offset(list ? dx : 0, dy);
+            foreach (BetterListViewItemBounds bounds in this.itemBounds.Values) bounds.Offset(dx, dy);
         }
 
-        private void UpdateScrollBar() {
-            if (this.scrollBar != null && this.scrollBar is HScrollBar != ScrollsHorizontally) {
-                Controls.Remove(this.scrollBar);
-                this.scrollBar.Dispose();
-                this.scrollBar = null;
-            }
-            if (this.scrollBar == null) {
-                if (!this.scrollBarShown) return;
-                this.scrollBar = ScrollsHorizontally ? (ScrollBar)new HScrollBar() : new VScrollBar();
-                this.scrollBar.TabStop = false;
-                this.scrollBar.ValueChanged += ScrollBarValueChanged;
-                Controls.Add(this.scrollBar);
-            }
+        private void UpdateScrollBars(bool horizontal, bool vertical) {
             this.scrollBarUpdating = true;
             Rectangle client = ClientRectangle;
-            int width = SystemInformation.VerticalScrollBarWidth;
-            int height = SystemInformation.HorizontalScrollBarHeight;
-            this.scrollBar.Bounds = ScrollsHorizontally
-                ? new Rectangle(client.Left + BorderSize, client.Bottom - BorderSize - height, Math.Max(0, client.Width - 2 * BorderSize), height)
-                : new Rectangle(client.Right - BorderSize - width, client.Top + BorderSize, width, Math.Max(0, client.Height - 2 * BorderSize));
-            if (this.scrollBarShown) {
-                this.scrollBar.Value = 0;
-                this.scrollBar.Minimum = 0;
-                this.scrollBar.Maximum = Math.Max(0, this.contentLength - 1);
-                this.scrollBar.LargeChange = Math.Max(1, ViewLength);
-                this.scrollBar.SmallChange = Math.Max(1, Font.Height + 4);
-                this.scrollBar.Value = this.scrollOffset;
-            }
-            this.scrollBar.Visible = this.scrollBarShown;
+            int width = vertical ? SystemInformation.VerticalScrollBarWidth : 0;
+            int height = horizontal ? SystemInformation.HorizontalScrollBarHeight : 0;
+            this.horizontalScrollBar = UpdateScrollBar(this.horizontalScrollBar, horizontal, new Rectangle(client.Left + BorderSize, client.Bottom - BorderSize - height, Math.Max(0, client.Width - 2 * BorderSize - width), height), this.contentSize.Width, this.itemsRectangle.Width, this.scrollOffset.X);
+            this.verticalScrollBar = UpdateScrollBar(this.verticalScrollBar, vertical, new Rectangle(client.Right - BorderSize - width, client.Top + BorderSize, width, Math.Max(0, client.Height - 2 * BorderSize - height)), this.contentSize.Height, this.itemsRectangle.Height, this.scrollOffset.Y);
             this.scrollBarUpdating = false;
         }
 
-        // Lays out every element; first without a scroll bar, again with one if the content overflows.
+        private T UpdateScrollBar<T>(T scrollBar, bool shown, Rectangle bounds, int contentLength, int viewLength, int value) where T : ScrollBar, new() {
+            if (scrollBar == null) {
+                if (!shown) return null;
+                scrollBar = new T();
+                scrollBar.TabStop = false;
+                scrollBar.ValueChanged += ScrollBarValueChanged;
+                Controls.Add(scrollBar);
+            }
+            scrollBar.Bounds = bounds;
+            if (shown) {
+                scrollBar.Value = 0;
+                scrollBar.Minimum = 0;
+                scrollBar.Maximum = Math.Max(0, contentLength - 1);
+                scrollBar.LargeChange = Math.Max(1, viewLength);
+                scrollBar.SmallChange = Math.Max(1, Font.Height + 4);
+                scrollBar.Value = value;
+            }
+            scrollBar.Visible = shown;
+            return scrollBar;
+        }
+
+        // Lays out every element; again with a scroll bar for each direction the content overflows.
         private void PerformListLayout() {
             this.layoutDirty = false;
             Rectangle client = ClientRectangle;
             Rectangle bordered = new Rectangle(client.Left + BorderSize, client.Top + BorderSize, Math.Max(0, client.Width - 2 * BorderSize), Math.Max(0, client.Height - 2 * BorderSize));
-            for (int pass = 0; pass < 2; pass++) {
-                this.scrollBarShown = pass == 1;
+            bool horizontal = false;
+            bool vertical = false;
+            for (int pass = 0; pass < 3; pass++) {
                 Rectangle inner = bordered;
-                if (this.scrollBarShown && ScrollsHorizontally) inner.Height = Math.Max(0, inner.Height - SystemInformation.HorizontalScrollBarHeight);
-                else if (this.scrollBarShown) inner.Width = Math.Max(0, inner.Width - SystemInformation.VerticalScrollBarWidth);
+                if (horizontal) inner.Height = Math.Max(0, inner.Height - SystemInformation.HorizontalScrollBarHeight);
+                if (vertical) inner.Width = Math.Max(0, inner.Width - SystemInformation.VerticalScrollBarWidth);
                 BuildLayout(inner);
-                if (this.contentLength <= ViewLength) break;
+                bool overflowsWidth = this.contentSize.Width > this.itemsRectangle.Width;
+                bool overflowsHeight = this.contentSize.Height > this.itemsRectangle.Height;
+                if (overflowsWidth == horizontal && overflowsHeight == vertical) break;
+                horizontal |= overflowsWidth;
+                vertical |= overflowsHeight;
             }
-            if (this.scrollBarShown && this.contentLength <= ViewLength) this.scrollBarShown = false;
             // Keep the scroll position within the new content, then move everything by it.
-            this.scrollOffset = Math.Max(0, Math.Min(this.scrollOffset, this.contentLength - ViewLength));
-            if (!this.scrollBarShown) this.scrollOffset = 0;
-            if (this.scrollOffset != 0) OffsetLayout(-this.scrollOffset);
-            UpdateScrollBar();
+            this.scrollOffset = new Point(Math.Max(0, Math.Min(this.scrollOffset.X, this.contentSize.Width - this.itemsRectangle.Width)), Math.Max(0, Math.Min(this.scrollOffset.Y, this.contentSize.Height - this.itemsRectangle.Height)));
+            if (this.scrollOffset != Point.Empty) OffsetLayout(-this.scrollOffset.X, -this.scrollOffset.Y);
+            UpdateScrollBars(horizontal, vertical);
         }
 
         // One group of items as laid out: its header (none for the plain list) and its top-level items.
@@ -422,7 +420,7 @@ namespace ComponentOwl.BetterListView {
                     y = LayoutGrid(context, section, sectionLeft, y);
                 }
             }
-            this.contentLength = view == BetterListViewView.List ? sectionLeft - this.itemsRectangle.Left : y - this.itemsRectangle.Top;
+            this.contentSize = view == BetterListViewView.List ? new Size(sectionLeft - this.itemsRectangle.Left, 0) : new Size(context.ColumnsWidth, y - this.itemsRectangle.Top);
         }
 
         // Lines a column header may take: a MultiLine header as many as its text needs, others
@@ -739,7 +737,7 @@ namespace ComponentOwl.BetterListView {
                 if (image != null) {
                     this.nativeImageMaximum = new Size(Math.Max(this.nativeImageMaximum.Width, image.Width), Math.Max(this.nativeImageMaximum.Height, image.Height));
                 }
-                if (View == BetterListViewView.SmallIcon || View == BetterListViewView.List) {
+                if (View == BetterListViewView.SmallIcon) {
                     this.widestContent = Math.Max(this.widestContent, MeasureWidth(item.SubItems[0].DisplayText, item.Font));
                 }
                 if (!IsRows) {
@@ -797,9 +795,10 @@ namespace ComponentOwl.BetterListView {
                 this.listItemMaximum = maximumWidth;
             }
 
-            // List view: an item's cell width, its check box, image and text side by side.
+            // List view: an item's cell width, its check box, image and text side by side (the text
+            // two pixels wider than measured: a last glyph such as "s" reaches a pixel past it).
             public int ListItemWidth(BetterListViewItem item) {
-                return Math.Min(this.listItemMaximum, this.listItemSpace + MeasureWidth(item.SubItems[0].DisplayText, item.Font));
+                return Math.Min(this.listItemMaximum, this.listItemSpace + MeasureWidth(item.SubItems[0].DisplayText, item.Font) + 2);
             }
 
             // The height DrawString gives a line of the font (a little more than Font.Height).

@@ -140,6 +140,12 @@ namespace ComponentOwl.BetterListView {
         internal Rectangle BoundsImage { get; set; }
 
         internal Rectangle BoundsText { get; set; }
+
+        internal void Offset(int dx, int dy) {
+            this.BoundsOuter = BetterListViewItemBounds.Moved(this.BoundsOuter, dx, dy);
+            this.BoundsImage = BetterListViewItemBounds.Moved(this.BoundsImage, dx, dy);
+            this.BoundsText = BetterListViewItemBounds.Moved(this.BoundsText, dx, dy);
+        }
     }
 
     /// <summary>The state an item is drawn in.</summary>

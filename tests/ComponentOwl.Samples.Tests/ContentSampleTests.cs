@@ -67,6 +67,13 @@ namespace ComponentOwl.Samples.Tests {
                 // The default source, List<Person>, with the sample's own columns.
                 Assert.Equal(new[] { "Person Name", "Person age (years)", "Male/Female" }, Enumerable.Range(0, listView.Columns.Count).Select(column => listView.Columns[column].Text));
                 Assert.Equal(new[] { "Lucy Linsey", "67", "Female" }, Row(listView.Items[0]));
+                // An age the source cannot take is refused there (a user picks ages from the sample's list of
+                // 20 to 80; one it cannot convert is put into that list here); the item shows the kept age.
+                UserInput.DoubleClick(listView, UserInput.Middle(listView.Items[0].Bounds.SubItemBounds[1].BoundsText));
+                var ages = listView.Controls.OfType<BetterListViewComboBoxEmbeddedControl>().Single();
+                ages.SelectedIndex = ages.Items.Add("abc");
+                UserInput.Key(ages, Keys.Enter);
+                Assert.Equal(new[] { "Lucy Linsey", "67", "Female" }, Row(listView.Items[0]));
 
                 source("String[]").Checked = true;
                 var array = (string[]) listView.DataSource;
@@ -110,6 +117,21 @@ namespace ComponentOwl.Samples.Tests {
                 Assert.Empty(dialogs);
                 Assert.Equal("16:10", view[2]["AspectRatioDisplay"]);
                 Assert.Equal("16:10", grid.Rows[2].Cells["AspectRatioDisplay"].Value);
+
+                // The last column lies past the right edge; the editor moved on to it with Right scrolls it
+                // into view, header and cells together, and the sample refuses a text that is no number.
+                BetterListViewColumnHeader users = listView.Columns[3];
+                string usersShare = listView.Items[2].SubItems[3].Text;
+                Assert.True(listView.GetBounds(users).BoundsOuter.Right > listView.ClientSize.Width);
+                UserInput.DoubleClick(listView, aspectRatioCell);
+                TextBox cellEditor = listView.Controls.OfType<TextBox>().Single();
+                cellEditor.Select(cellEditor.TextLength, 0);
+                UserInput.Key(cellEditor, Keys.Right);
+                Rectangle header = listView.GetBounds(users).BoundsOuter;
+                Assert.InRange(header.Right, header.Width, listView.ClientSize.Width);
+                Assert.Equal(header.Left, listView.Items[2].Bounds.SubItemBounds[3].BoundsOuter.Left);
+                Assert.Equal(new[] { "Label Edit" }, CloseDialogs(form, () => Edit(listView, () => { }, "many")));
+                Assert.Equal(usersShare, listView.Items[2].SubItems[3].Text);
 
                 // Bound columns: the enum column shows the enum's names, as the grid does.
                 GalleryTests.Find<ComboBox>(sample.OptionsControl).Single().SelectedIndex = 1;

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using ComponentOwl.BetterListView;
 using ComponentOwl.BetterListView.Samples.CSharp;
@@ -59,12 +60,22 @@ namespace ComponentOwl.Samples.Tests {
                     previous = shown.First();
                 }
 
-                // Where no browser starts, a click on the link shows the address (closed here) and the gallery stays open.
+                // Where no browser starts, a click on the link shows the address in a dialog (its message is
+                // read from Mono's message box form, then it is closed) and the gallery stays open.
+                var messages = new List<string>();
                 using (var timer = new Timer { Interval = 100 }) {
-                    timer.Tick += delegate { Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.Close()); };
+                    timer.Tick += delegate {
+                        foreach (Form dialog in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList()) {
+                            FieldInfo message = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
+                            messages.Add(message != null ? (string) message.GetValue(dialog) : dialog.Text);
+                            dialog.Close();
+                        }
+                    };
                     timer.Start();
                     UserInput.Click(Find<LinkLabel>(form).Single(), new Point(10, 10));
                 }
+                var samples = (SamplesFormAttribute) Attribute.GetCustomAttribute(typeof(MainForm), typeof(SamplesFormAttribute));
+                Assert.Equal(new[] { samples.Url }, messages);
                 Assert.True(form.Visible);
             }
         }

@@ -81,7 +81,7 @@ namespace ComponentOwl.Samples.Tests {
         public void ThreeStateCheckBoxesCycleAsTheOptionsSay() {
             var sample = new CheckBoxesSampleControl();
             var listView = (BetterListView.BetterListView) sample.Component;
-            using (SampleHost.Show(sample, 400, 120)) {
+            using (SampleHost.Show(sample, 200, 120)) {
                 Control options = sample.OptionsControl;
                 BetterListViewItem fred = listView.Items[0], radio = listView.Items[5];
                 Assert.Equal(BetterListViewView.List, listView.View);
@@ -115,12 +115,30 @@ namespace ComponentOwl.Samples.Tests {
                 ClickCheckBox(listView, radio);
                 Assert.Equal(CheckState.Checked, radio.CheckState);
 
-                // Two-state check boxes, shown on every item, in Details view; Space toggles the focused item.
+                // Keys in List view: Right and Left go to the next and previous column; with columns past the
+                // view, PageDown goes to the last item wholly in view, the next PageDown a view's width on.
+                ClickItem(listView, fred);
+                BetterListViewItem nextColumn = listView.Items.First(item => item.Bounds.BoundsOuter.Left > fred.Bounds.BoundsOuter.Right);
+                UserInput.Key(listView, Keys.Right);
+                Assert.Same(nextColumn, listView.FocusedItem);
+                UserInput.Key(listView, Keys.Left);
+                Assert.Same(fred, listView.FocusedItem);
+                Assert.True(radio.Bounds.BoundsOuter.Right > listView.ClientSize.Width);
+                UserInput.Key(listView, Keys.PageDown);
+                BetterListViewItem pageEnd = listView.FocusedItem;
+                Assert.True(pageEnd.Bounds.BoundsOuter.Right <= listView.ClientSize.Width && listView.Items[pageEnd.Index + 1].Bounds.BoundsOuter.Right > listView.ClientSize.Width);
+                UserInput.Key(listView, Keys.PageDown);
+                Assert.True(listView.FocusedItem.Index > pageEnd.Index);
+
+                // Two-state check boxes, shown on every item, in Details view, which opens at the top (not
+                // scrolled down as far as List view was scrolled right); Space toggles the focused item.
                 SampleHost.Named<CheckBox>(options, "checkBoxThreeState").Checked = false;
                 SampleHost.Named<CheckBox>(options, "checkBoxHide").Checked = false;
                 SampleHost.Named<ComboBox>(options, "comboBoxView").SelectedIndex = (int) BetterListViewView.Details;
                 Assert.Equal(BetterListViewCheckBoxes.TwoState, listView.CheckBoxes);
                 Assert.Equal(BetterListViewView.Details, listView.View);
+                Assert.InRange(fred.Bounds.BoundsOuter.Top, 0, fred.Bounds.BoundsOuter.Height);
+                ClickItem(listView, fred);
                 BetterListViewItem rss = listView.Items[3], watchmen = listView.Items[2];
                 Assert.False(rss.Bounds.BoundsCheckBox.IsEmpty);
                 ClickCheckBox(listView, rss);
