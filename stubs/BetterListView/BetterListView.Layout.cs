@@ -213,8 +213,13 @@ namespace ComponentOwl.BetterListView {
             if (this.layoutDirty) PerformListLayout();
         }
 
+        // The offset kept within the content: from none to the content's length less the view's.
+        private Point ClampScrollOffset(Point value) {
+            return new Point(Math.Max(0, Math.Min(value.X, this.contentSize.Width - this.itemsRectangle.Width)), Math.Max(0, Math.Min(value.Y, this.contentSize.Height - this.itemsRectangle.Height)));
+        }
+
         private void SetScrollOffset(Point value) {
-            value = new Point(Math.Max(0, Math.Min(value.X, this.contentSize.Width - this.itemsRectangle.Width)), Math.Max(0, Math.Min(value.Y, this.contentSize.Height - this.itemsRectangle.Height)));
+            value = ClampScrollOffset(value);
             if (value == this.scrollOffset) return;
             OffsetLayout(this.scrollOffset.X - value.X, this.scrollOffset.Y - value.Y);
             this.scrollOffset = value;
@@ -291,7 +296,7 @@ namespace ComponentOwl.BetterListView {
                 vertical |= overflowsHeight;
             }
             // Keep the scroll position within the new content, then move everything by it.
-            this.scrollOffset = new Point(Math.Max(0, Math.Min(this.scrollOffset.X, this.contentSize.Width - this.itemsRectangle.Width)), Math.Max(0, Math.Min(this.scrollOffset.Y, this.contentSize.Height - this.itemsRectangle.Height)));
+            this.scrollOffset = ClampScrollOffset(this.scrollOffset);
             if (this.scrollOffset != Point.Empty) OffsetLayout(-this.scrollOffset.X, -this.scrollOffset.Y);
             UpdateScrollBars(horizontal, vertical);
         }
