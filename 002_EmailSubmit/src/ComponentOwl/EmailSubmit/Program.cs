@@ -53,7 +53,7 @@ namespace ComponentOwl.EmailSubmit
                 sb.AppendFormat("x={0}", Uri.EscapeDataString(sEmail));
                 sb.AppendFormat("&r={0}", Uri.EscapeDataString(sFirstName));
                 sb.Append("&t=ComponentOwl");
-                sb.AppendFormat("&e={0}", sProductCode);
+                sb.AppendFormat("&e={0}", Uri.EscapeDataString(sProductCode));
                 string szData = sb.ToString();
                 // Create the encoding object.
                 ASCIIEncoding encoding = new ASCIIEncoding();
@@ -75,9 +75,15 @@ namespace ComponentOwl.EmailSubmit
                 Email1.ContentLength = data1.Length;
                 // Get the request stream.
                 Stream newStream1 = Email1.GetRequestStream();
-                // Write the data.
-                newStream1.Write(data1, 0, data1.Length);
-                newStream1.Close();
+                // Write the data. The stream is closed even when the write fails.
+                try
+                {
+                    newStream1.Write(data1, 0, data1.Length);
+                }
+                finally
+                {
+                    newStream1.Close();
+                }
                 // Get the response.
                 WebResponse response1 = Email1.GetResponse();
                 // Get a stream with the data.
@@ -86,6 +92,9 @@ namespace ComponentOwl.EmailSubmit
                 StreamReader reader = new StreamReader(stream);
                 // Read to the end.
                 string szResponseBody = reader.ReadToEnd();
+                // Closing the reader closes the response stream; the response is closed with it.
+                reader.Close();
+                response1.Close();
                 // The reply must match this text exactly. Any other body, even with extra
                 // whitespace, returns false at once without a retry.
                 if (szResponseBody == "Your email address has been successfully submitted to vendor.example.")
