@@ -132,7 +132,8 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
     }
 
     private void BetterListViewOnAfterLabelEditCancel(object sender, BetterListViewLabelEditCancelEventArgs eventArgs) {
-      if (this.GetDataSourceType() != DataSourceType.DataView) {
+      DataSourceType dataSource = this.GetDataSourceType();
+      if (dataSource != DataSourceType.DataTable && dataSource != DataSourceType.DataView) {
         return;
       }
 
@@ -142,7 +143,8 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
       string member = this.listView.Columns.Count != 0 ?
         this.listView.Columns[eventArgs.SubItem.Index].DisplayMember :
         this.listView.DisplayMember;
-      Type dataType = ((DataView) this.listView.DataSource).Table.Columns[member].DataType;
+      DataTable table = dataSource == DataSourceType.DataView ? ((DataView) this.listView.DataSource).Table : (DataTable) this.listView.DataSource;
+      Type dataType = table.Columns[member].DataType;
       TypeConverter converter = TypeDescriptor.GetConverter(dataType);
 
       try {

@@ -206,6 +206,11 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
 			{
 				this.components.Dispose();
 			}
+			if (disposing && this.iconFolder != null)
+			{
+				this.iconFolder.Dispose();
+				this.iconFile.Dispose();
+			}
 			base.Dispose(disposing);
 		}
 		#endregion

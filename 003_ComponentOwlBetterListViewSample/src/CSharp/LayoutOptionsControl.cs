@@ -118,6 +118,8 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
 			this.trackBarGroupSize.Maximum = maximumGroupSize;
 			this.CurrentGroupSize = minimumGroupSize;
 
+			this.trackBarGroupTextPadding.Minimum = MinimumPadding;
+			this.trackBarGroupTextPadding.Maximum = MaximumPadding;
 			this.CurrentGroupTextPadding = DefaultGroupTextPadding;
 
 			var items = this.listView.LayoutItemsCurrent;
@@ -140,7 +142,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
 			this.isUpdating = false;
 
 			// This is the starting value before any slider has moved.
-			this.lastModifiedValue = LastModifiedValue.ItemOuterPadding;
+			this.lastModifiedValue = LastModifiedValue.None;
 		}
 
 		/// <summary>

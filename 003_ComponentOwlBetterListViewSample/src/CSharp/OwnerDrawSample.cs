@@ -153,7 +153,10 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
 				else buttonStatus = eventArgs.Group.IsExpanded ? 1 : 0;
 				// The 16x16 source frame is scaled into the button bounds using the bilinear mode
 				// set above.
-				eventArgs.Graphics.DrawImage(this.imageListExpando.Images[buttonStatus], eventArgs.GroupBounds.BoundsExpandButton, 0, 0, SizeExpandButton, SizeExpandButton, GraphicsUnit.Pixel);
+				// The image list hands out a new copy of the image each time, so it is disposed here.
+				Image buttonImage = this.imageListExpando.Images[buttonStatus];
+				eventArgs.Graphics.DrawImage(buttonImage, eventArgs.GroupBounds.BoundsExpandButton, 0, 0, SizeExpandButton, SizeExpandButton, GraphicsUnit.Pixel);
+				buttonImage.Dispose();
 
 				// Draw custom selection.
 				Brush backgroundBrush = new LinearGradientBrush(eventArgs.GroupBounds.BoundsSelection, Color.FromArgb(64, Color.Orange), Color.Transparent, LinearGradientMode.Vertical);

@@ -598,6 +598,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
         }
         catch (Exception ex)
         {
+          this.Cursor = Cursors.Default;
           MessageBox.Show(string.Format(System.Globalization.CultureInfo.CurrentCulture, "An error occured during loading content:{0}'{1}'.", Environment.NewLine, ex.Message), CaptionLoad, MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
 

@@ -158,8 +158,8 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 			Else
 				Dim rootItem As FolderListViewItem
 				For Each rootItem In Me.Items
-					If rootItem.IsExpanded Then
-						Renew(rootItem)
+					If rootItem.IsExpanded AndAlso Renew(rootItem) Then
+						Exit For
 					End If
 				Next
 			End If
