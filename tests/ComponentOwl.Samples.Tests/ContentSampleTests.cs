@@ -94,6 +94,16 @@ namespace ComponentOwl.Samples.Tests {
                 Edit(listView, listView.BeginEdit, "Accountant");
                 UserInput.Click(listView, UserInput.Middle(listView.GetBounds(listView.Columns[0]).BoundsOuter));
                 Assert.Equal("Accountant", listView.Items[0].Text);
+                // Add in the sorted table opens the new row, sorted first, so the label reaches that row alone.
+                Func<string, Button> button = name => GalleryTests.Find<Button>(sample.ContentControl).Single(found => found.Name == name);
+                object[] titles = table.Rows.Cast<DataRow>().Select(row => row["ContactTitle"]).ToArray();
+                Edit(listView, button("buttonAddListView").PerformClick, "Zed");
+                Assert.Equal(titles.Concat(new object[] { "Zed" }), table.Rows.Cast<DataRow>().Select(row => row["ContactTitle"]));
+                // Remove takes all three selected rows.
+                listView.SelectedIndices.Set(new[] { 0, 1, 2 });
+                string[][] kept = listView.Items.Skip(3).Select(Row).ToArray();
+                button("buttonRemoveListView").PerformClick();
+                Assert.Equal(kept, listView.Items.Select(Row));
 
                 source("DataView").Checked = true;
                 var view = (DataView) listView.DataSource;
@@ -136,6 +146,12 @@ namespace ComponentOwl.Samples.Tests {
                 // Bound columns: the enum column shows the enum's names, as the grid does.
                 GalleryTests.Find<ComboBox>(sample.OptionsControl).Single().SelectedIndex = 1;
                 Assert.Equal(new[] { "XGA", "eXtended Graphics Array", "Ratio4_3", "5.64", "4:3" }, Row(listView.Items[0]));
+
+                // Without columns, the person list edits the name in a text box.
+                source("List<Person>").Checked = true;
+                GalleryTests.Find<ComboBox>(sample.OptionsControl).Single().SelectedIndex = 0;
+                Edit(listView, () => UserInput.DoubleClick(listView, UserInput.Middle(listView.Items[0].Bounds.BoundsOuter)), "Lucy L");
+                Assert.Equal("Lucy L", ((List<Person>) listView.DataSource)[0].Name);
             }
         }
 

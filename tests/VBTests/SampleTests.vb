@@ -333,6 +333,12 @@ Namespace ComponentOwl.BetterListView.Samples.VB.Tests
               Key(folders, Keys.Right)
               Assert.True(alpha.IsExpanded)
               Assert.Equal(New String() {"y", "z"}, Texts(alpha.ChildItems))
+              ' Collapsing and expanding the folder above keeps alpha's subtree: z still holds its subfolder.
+              Click(folders, TextMiddle(current))
+              Key(folders, Keys.Left)
+              Key(folders, Keys.Right)
+              Assert.Equal(New String() {"deep"}, Texts(alpha.ChildItems(1).ChildItems))
+              Click(folders, TextMiddle(alpha))
 
               ' A double click on a folder in the file list opens it there and in the tree.
               DoubleClick(files, TextMiddle(files.Items.Cast(Of BetterListViewItem)().Single(Function(item) item.Text = "y")))

@@ -269,7 +269,10 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
             break;
           }
         case DataSourceType.ListPerson: {
-            string columnMember = this.listView.Columns[eventArgs.SubItem.Index].DisplayMember;
+            // Without columns, the cell shows the list's DisplayMember.
+            string columnMember = this.listView.Columns.Count != 0 ?
+              this.listView.Columns[eventArgs.SubItem.Index].DisplayMember :
+              this.listView.DisplayMember;
             if (columnMember.Equals("Name", StringComparison.Ordinal)) {
               control = new BetterListViewTextBoxEmbeddedControl();
             }
@@ -325,12 +328,14 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
         return;
       }
 
+      DataRow newRow = null;
       if (dataSource == DataSourceType.ListPerson) {
         ((List<Person>) this.listView.DataSource).Add(new Person());
       }
       else if (dataSource == DataSourceType.DataTable || dataSource == DataSourceType.DataView) {
         DataTable table = dataSource == DataSourceType.DataTable ? (DataTable) this.listView.DataSource : ((DataView) this.listView.DataSource).Table;
-        table.Rows.Add(table.NewRow());
+        newRow = table.NewRow();
+        table.Rows.Add(newRow);
       }
       else {
         // Any source other than the fixed array, the person list or a table cannot take new rows
@@ -345,8 +350,14 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
 
       CurrencyManager bindingContext = (CurrencyManager) this.listView.BindingContext[this.listView.DataSource];
       bindingContext.Refresh();
-      // Moves to the row just appended so that BeginEdit opens it.
+      // Moves to the row just appended so that BeginEdit opens it. A sorted view puts a new table row
+      // in its sorted place, so that place is looked up.
       bindingContext.Position = bindingContext.Count - 1;
+      for (int index = 0; newRow != null && index < bindingContext.Count; index++) {
+        if (((DataRowView) bindingContext.List[index]).Row == newRow) {
+          bindingContext.Position = index;
+        }
+      }
       this.listView.Focus();
       this.listView.BeginEdit();
     }
@@ -376,12 +387,18 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
           0;
       }
 
+      // The indices are copied first, since each removal reloads the list's items and selection.
+      int[] removedIndices = new int[selectedIndices.Count];
+      for (int index = 0; index < removedIndices.Length; index++) {
+        removedIndices[index] = selectedIndices[index];
+      }
+
       bindingContext.SuspendBinding();
       this.listView.BeginUpdate();
       // Walks backwards so each removal leaves lower stored indices unchanged, provided the
       // selection is in ascending order.
-      for (int index = selectedIndices.Count - 1; index >= 0; index--) {
-        bindingContext.RemoveAt(selectedIndices[index]);
+      for (int index = removedIndices.Length - 1; index >= 0; index--) {
+        bindingContext.RemoveAt(removedIndices[index]);
       }
       this.listView.EndUpdate();
       bindingContext.ResumeBinding();

@@ -330,10 +330,13 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 			End If
 			
 			' Loads each child one level ahead. Children that have subfolders then already own
-			' child items, which double click and collapse rely on.
+			' child items, which double click and collapse rely on. An expanded child keeps the
+			' subtree that collapsing left it.
 			For Each subItem As FolderListViewItem In item.ChildItems
 				UpdateItemIcon(subItem)
-				AddDirectories(subItem)
+				If Not subItem.IsExpanded Then
+					AddDirectories(subItem)
+				End If
 			Next
 			
 			EndUpdate
