@@ -2,7 +2,6 @@ using System;
 using System.IO;
 using System.Net;
 using System.Text;
-using ComponentOwl.EmailSubmit;
 
 namespace ComponentOwl.EmailSubmit
 {
@@ -27,11 +26,11 @@ namespace ComponentOwl.EmailSubmit
 
             // Missing arguments stay as empty strings and are still submitted.
             if (args.Length > 0)
-				sEmail = (string)args[0];
+				sEmail = args[0];
             if (args.Length > 1)
-                sFirstName = (string)args[1];
+                sFirstName = args[1];
             if (args.Length > 2)
-                sProductCode = (string)args[2];
+                sProductCode = args[2];
             return SendEmailAdddressToComponentOwl(sEmail, sFirstName, sProductCode) ? 0 : 1;
         }
 
@@ -58,43 +57,43 @@ namespace ComponentOwl.EmailSubmit
                 // Create the encoding object.
                 ASCIIEncoding encoding = new ASCIIEncoding();
                 // Encode the data.
-                byte[] data1 = encoding.GetBytes(szData);
+                byte[] data = encoding.GetBytes(szData);
                 // Create the web request.
-                WebRequest Email1 = WebRequest.Create("http://submit.example/EmailSubmit/Submit");
+                WebRequest request = WebRequest.Create("http://submit.example/EmailSubmit/Submit");
 
                 // Odd attempts set the proxy to null to go direct, and even attempts keep the
                 // default proxy, so Tries 0 goes through the proxy, Tries 1 bypasses it, and so
                 // on.
                 if (Tries % 2 == 1)
-                    Email1.Proxy = null;
+                    request.Proxy = null;
 
                 // Set the request method to POST.
-                Email1.Method = "POST";
-                Email1.ContentType = "application/x-www-form-urlencoded";
+                request.Method = "POST";
+                request.ContentType = "application/x-www-form-urlencoded";
                 // Set the content length for the request.
-                Email1.ContentLength = data1.Length;
+                request.ContentLength = data.Length;
                 // Get the request stream.
-                Stream newStream1 = Email1.GetRequestStream();
+                Stream newStream = request.GetRequestStream();
                 // Write the data. The stream is closed even when the write fails.
                 try
                 {
-                    newStream1.Write(data1, 0, data1.Length);
+                    newStream.Write(data, 0, data.Length);
                 }
                 finally
                 {
-                    newStream1.Close();
+                    newStream.Close();
                 }
                 // Get the response.
-                WebResponse response1 = Email1.GetResponse();
+                WebResponse response = request.GetResponse();
                 // Get a stream with the data.
-                Stream stream = response1.GetResponseStream();
+                Stream stream = response.GetResponseStream();
                 // Read from the stream.
                 StreamReader reader = new StreamReader(stream);
                 // Read to the end.
                 string szResponseBody = reader.ReadToEnd();
                 // Closing the reader closes the response stream; the response is closed with it.
                 reader.Close();
-                response1.Close();
+                response.Close();
                 // The reply must match this text exactly. Any other body, even with extra
                 // whitespace, returns false at once without a retry.
                 if (szResponseBody == "Your email address has been successfully submitted to vendor.example.")
@@ -106,7 +105,7 @@ namespace ComponentOwl.EmailSubmit
                     return false;
                 }
             }
-            catch(WebException ex)
+            catch(WebException)
             {
                 // Only WebException is caught and retried. Any other exception leaves this method.
                 System.Threading.Thread.Sleep(5000);
