@@ -23,8 +23,8 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
                 // The cast relies on SetControls having registered the ThumbnailsOptionsControl as
                 // OptionsControl.
                 var ucControl=(ThumbnailsOptionsControl)OptionsControl;
-                if(eventArgs.Delta>0) ucControl.CurrentThumbnailSize=Math.Min(ucControl.CurrentThumbnailSize+1, 16);
-                else ucControl.CurrentThumbnailSize=Math.Max(ucControl.CurrentThumbnailSize-1, 1);
+                if(eventArgs.Delta>0) ucControl.CurrentThumbnailSize=Math.Min(ucControl.CurrentThumbnailSize+1, ThumbnailsOptionsControl.MaximumThumbnailSize);
+                else ucControl.CurrentThumbnailSize=Math.Max(ucControl.CurrentThumbnailSize-1, ThumbnailsOptionsControl.MinimumThumbnailSize);
             }
         }
     }
