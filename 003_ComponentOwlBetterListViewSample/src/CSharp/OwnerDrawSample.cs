@@ -128,10 +128,10 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
 		protected override void OnDrawGroup(BetterListViewDrawGroupEventArgs eventArgs) {
 
 			// Skip default graphics.
-			var first = (eventArgs.Group.Index == 1);
+			var secondGroup = (eventArgs.Group.Index == 1);
 			// These flags must be set before the base call so the base skips the default button
 			// and separator. The custom ones below replace them.
-			if (first) {
+			if (secondGroup) {
 				eventArgs.DrawExpandButton = false;
 				eventArgs.DrawSeparator = false;
 			}

@@ -41,9 +41,9 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
 
 			// Set others check state when an item is checked.
 			if (eventArgs.NewCheckState == CheckState.Checked && eventArgs.Item.ParentItem != null)
-				foreach (BetterListViewItem parentItem in eventArgs.Item.ParentItem)
-					if (!ReferenceEquals(parentItem, eventArgs.Item))
-						parentItem.Checked = false;
+				foreach (BetterListViewItem siblingItem in eventArgs.Item.ParentItem)
+					if (!ReferenceEquals(siblingItem, eventArgs.Item))
+						siblingItem.Checked = false;
 		}
 
 	}

@@ -70,10 +70,10 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
                 TextTrimming=TextTrimming.EllipsisCharacter
             };
             item1.ChildItems.Add(item2);
-            var item3=new BetterListViewSubItem("Sub-item with ToolTips") {
+            var item1SubItem=new BetterListViewSubItem("Sub-item with ToolTips") {
                 Image=imageSubItem
             };
-            item1.SubItems.Add(item3);
+            item1.SubItems.Add(item1SubItem);
             // The 16 pixel square in this text must match the rectangle given to its tooltip and
             // the outline drawn in BetterListViewOnDrawItem.
             var item4=new BetterListViewItem("This item has a custom ToolTip in user-defined location (16 pixel square at the top left corner of this item") {
@@ -81,10 +81,10 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
                 Image=imageItem,
                 TextTrimming=TextTrimming.EllipsisCharacter
             };
-            var item5=new BetterListViewSubItem("Owner-drawn ToolTip is here.") {
+            var item4SubItem=new BetterListViewSubItem("Owner-drawn ToolTip is here.") {
                 Image=imageSubItem
             };
-            item4.SubItems.Add(item5);
+            item4.SubItems.Add(item4SubItem);
             betterListView.Items.Add(item1);
             betterListView.Items.Add(item4);
             // Index 0 is group1, the only group added. Both items join it after being placed in
@@ -107,15 +107,15 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
             item2.ToolTips.Add(new BetterListViewToolTipInfo(BetterListViewToolTipLocation.CheckBox, "child item check box"));
             item2.ToolTips.Add(new BetterListViewToolTipInfo(BetterListViewToolTipLocation.Text, "child item text"));
             // Sub-item ToolTips.
-            item3.ToolTips.Add(new BetterListViewToolTipInfo(BetterListViewToolTipLocation.Image, "sub-item image"));
-            item3.ToolTips.Add(new BetterListViewToolTipInfo(BetterListViewToolTipLocation.Text, "sub-item text"));
+            item1SubItem.ToolTips.Add(new BetterListViewToolTipInfo(BetterListViewToolTipLocation.Image, "sub-item image"));
+            item1SubItem.ToolTips.Add(new BetterListViewToolTipInfo(BetterListViewToolTipLocation.Text, "sub-item text"));
             // Item ToolTip.
             var item4ToolTip=new BetterListViewToolTipInfo(BetterListViewToolTipLocation.Custom, "Owner-drawn ToolTip text.") {
                 ToolTipOwnerDraw=true
             };
             // ToolTipOwnerDraw makes BetterListViewOnDrawToolTip paint this tooltip instead of the
             // default look.
-            item5.ToolTips.Add(item4ToolTip);
+            item4SubItem.ToolTips.Add(item4ToolTip);
             // Same 16 by 16 size as the outline in BetterListViewOnDrawItem. Change the two
             // together.
             item4.ToolTips.Add(new BetterListViewToolTipInfo(new Rectangle(0, 0, 16, 16), "ToolTip on custom location"));
