@@ -276,7 +276,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
                 case TaskListViewColumnType.DateCreated:
                     // An empty date text marks a task created without a date; such cells are not
                     // editable.
-                    control = string.IsNullOrEmpty(eventArgs.SubItem.Text) ? (IBetterListViewEmbeddedControl)null : new BetterListViewDateTimePickerEmbeddedControl();
+                    control = string.IsNullOrEmpty(eventArgs.SubItem.Text) ? null : new BetterListViewDateTimePickerEmbeddedControl();
                     break;
                 case TaskListViewColumnType.PercentDone:
                     control = null;

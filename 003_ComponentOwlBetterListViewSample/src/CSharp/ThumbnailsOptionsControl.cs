@@ -134,8 +134,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
                     // style.
                     if (borderStyle == ImageBorderType.CornersMask)
                         continue;
-                    var styleString = borderStyle.ToString();
-                    this.comboBoxBorderStyle.Items.Add(styleString);
+                    this.comboBoxBorderStyle.Items.Add(borderStyle.ToString());
                 }
                 this.comboBoxBorderStyle.EndUpdate();
 
