@@ -23,10 +23,10 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
         public GroupsSampleControl() {
             // Both images come from resources embedded in this assembly. GetManifestResourceStream
             // returns null when a name does not match, so the image cannot be created.
-            Assembly _assemblyx = Assembly.GetExecutingAssembly();
+            Assembly _assembly = Assembly.GetExecutingAssembly();
 
-            Image _imageGroup = (Image)Image.FromStream(_assemblyx.GetManifestResourceStream(PathIconGroup));
-            Image _imageItem = (Image)Image.FromStream(_assemblyx.GetManifestResourceStream(PathIconItem));
+            Image _imageGroup = Image.FromStream(_assembly.GetManifestResourceStream(PathIconGroup));
+            Image _imageItem = Image.FromStream(_assembly.GetManifestResourceStream(PathIconItem));
 
             BetterListView listview = new BetterListView();
 
