@@ -179,9 +179,9 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
       bindingContext.SuspendBinding();
       this.listView.BeginUpdate();
 
-      Set<int> indexMash = new Set<int>();
+      Set<int> sourceIndices = new Set<int>();
       foreach (BetterListViewItem item in eventArgs.SourceItems) {
-        indexMash.Add(item.Index);
+        sourceIndices.Add(item.Index);
       }
 
       DataSourceType dataSource = this.GetDataSourceType();
@@ -194,13 +194,13 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
         // D], moving {0} to target 3 gives B, C, A, D.
         for (int index1 = 0, index2 = 0; index1 <= tempArray.Length; index1++) {
           if (index1 == eventArgs.TargetAddress.Index) {
-            // Moved items go in as a block, in the order indexMash enumerates them.
-            foreach (int item in indexMash) {
+            // Moved items go in as a block, in the order sourceIndices enumerates them.
+            foreach (int item in sourceIndices) {
               array[index2] = tempArray[item];
               index2++;
             }
           }
-          if (index1 < tempArray.Length && !indexMash.Contains(index1)) {
+          if (index1 < tempArray.Length && !sourceIndices.Contains(index1)) {
             array[index2] = tempArray[index1];
             index2++;
           }
@@ -219,11 +219,11 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
         table.Rows.Clear();
         for (int index1 = 0; index1 <= rowList.Count; index1++) {
           if (index1 == eventArgs.TargetAddress.Index) {
-            foreach (int item in indexMash) {
+            foreach (int item in sourceIndices) {
               table.Rows.Add(rowList[item]);
             }
           }
-          if (index1 < rowList.Count && !indexMash.Contains(index1)) {
+          if (index1 < rowList.Count && !sourceIndices.Contains(index1)) {
             table.Rows.Add(rowList[index1]);
           }
         }
@@ -235,11 +235,11 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
         collection.Clear();
         for (int index1 = 0; index1 <= array.Length; index1++) {
           if (index1 == eventArgs.TargetAddress.Index) {
-            foreach (int item in indexMash) {
+            foreach (int item in sourceIndices) {
               collection.Add(array[item]);
             }
           }
-          if (index1 < array.Length && !indexMash.Contains(index1)) {
+          if (index1 < array.Length && !sourceIndices.Contains(index1)) {
             collection.Add(array[index1]);
           }
         }
