@@ -78,9 +78,9 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
             // the end. Being readonly, the flag can only be set here, so after construction it
             // stays false.
             this.isUpdating = true;
-            this.CurrentDataSourceType = DataSourceType.ListPerson;
+            this.CurrentDataSourceType = DefaultDataSourceType;
             this.CurrentColumnBindingMethod = this.DefaultColumnBindingMethod;
-            this.CurrentBindPosition = true;
+            this.CurrentBindPosition = DefaultBindPosition;
             this.isUpdating = false;
             this.UpdateView();
         }
@@ -109,9 +109,9 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
         private void UpdateView() {
             // Pobierz źródło danych.
             Object dataSource;
-            String dataMember;
+            String displayMember;
             CustomColumnInfo[] customColumnInfos;
-            DataSources.GetDataSource(this.CurrentDataSourceType, out dataSource, out dataMember,
+            DataSources.GetDataSource(this.CurrentDataSourceType, out dataSource, out displayMember,
                 out customColumnInfos);
             // Przygotuj BetterListView.
             this.listView.BeginUpdate();
@@ -124,7 +124,7 @@ namespace ComponentOwl.BetterListView.Samples.CSharp {
                     // Brak kolumn.
                     this.listView.ColumnReorderMode = BetterListViewColumnReorderMode.Disabled;
                     this.listView.DataBindColumns = false;
-                    this.listView.DisplayMember = dataMember;
+                    this.listView.DisplayMember = displayMember;
                     break;
                 case ColumnBindingMethod.Enabled:
                     // Kolumny wiązane z danymi.
