@@ -17,10 +17,9 @@ namespace ComponentOwl.BetterListView.Samples.CSharp
             var sampleBetterListView = new BetterListView();
             sampleBetterListView.BeginUpdate();
 
-            var collection = sampleBetterListView.Items;
             // Instruction item placed outside every group. It cannot be selected, so it only shows
             // the note.
-            collection.Add(new BetterListViewItem
+            sampleBetterListView.Items.Add(new BetterListViewItem
                 {
                     Font = new Font(font, FontStyle.Italic),
                     ForeColor = SystemColors.GrayText,
