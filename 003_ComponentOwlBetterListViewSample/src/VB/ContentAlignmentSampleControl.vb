@@ -29,13 +29,13 @@ Namespace ComponentOwl.BetterListView.Samples.VB
                 New BetterListViewColumnHeader() { _
                     New BetterListViewColumnHeader() With {.AlignVertical = TextAlignmentVertical.Top, .Image = imageColumn, .Text = "Top", .Width = CInt(64 * 2.25)}, _
                     New BetterListViewColumnHeader() With {.AlignVertical = TextAlignmentVertical.Middle, .Image = imageColumn, .Text = "Middle", .Width = CInt(64 * 2.25)}, _
-                    New BetterListViewColumnHeader() With {.AlignHorizontalImage = CType(0, BetterListViewImageAlignmentHorizontal), .AlignVertical = TextAlignmentVertical.Bottom, .Image = imageColumn, .Text = "Bottom", .Width = CInt(64 * 2.25)}, _
-                    New BetterListViewColumnHeader() With {.AlignHorizontalImage = CType(6, BetterListViewImageAlignmentHorizontal), .AlignVertical = TextAlignmentVertical.Bottom, .Image = imageColumn, .Width = 64} _
+                    New BetterListViewColumnHeader() With {.AlignHorizontalImage = BetterListViewImageAlignmentHorizontal.Left, .AlignVertical = TextAlignmentVertical.Bottom, .Image = imageColumn, .Text = "Bottom", .Width = CInt(64 * 2.25)}, _
+                    New BetterListViewColumnHeader() With {.AlignHorizontalImage = BetterListViewImageAlignmentHorizontal.Right, .AlignVertical = TextAlignmentVertical.Bottom, .Image = imageColumn, .Width = 64} _
                     })
 
             listView.Groups.AddRange( _
                 New BetterListViewGroup() { _
-                    New BetterListViewGroup() With {.Header = "Image alignment", .HeaderAlignmentHorizontalImage = CType(0, BetterListViewImageAlignmentHorizontal), .Image = imageGroup}, _
+                    New BetterListViewGroup() With {.Header = "Image alignment", .HeaderAlignmentHorizontalImage = BetterListViewImageAlignmentHorizontal.Left, .Image = imageGroup}, _
                     New BetterListViewGroup() With {.Header = "Text alignment", .HeaderAlignmentHorizontal = TextAlignmentHorizontal.Center, .Image = imageGroup} _
                     })
 
@@ -44,13 +44,13 @@ Namespace ComponentOwl.BetterListView.Samples.VB
             Dim item = New BetterListViewItem() With {.Group = listView.Groups(0), .Text = "Centered"}
             ' This item is built outside the array so its image-only sub-item can be added before
             ' the item joins the list.
-            item.SubItems.Add(New BetterListViewSubItem() With {.AlignHorizontalImage = CType(6, BetterListViewImageAlignmentHorizontal), .Image = imageItem})
+            item.SubItems.Add(New BetterListViewSubItem() With {.AlignHorizontalImage = BetterListViewImageAlignmentHorizontal.Right, .Image = imageItem})
 
             listView.Items.AddRange( _
                 New BetterListViewItem() { _
                     item, _
                     New BetterListViewItem("Image before text") With {.Group = listView.Groups(0), .Image = imageItem}, _
-                    New BetterListViewItem("Image after text") With {.AlignHorizontalImage = CType(0, BetterListViewImageAlignmentHorizontal), .AlignVerticalImage = CType(1, BetterListViewImageAlignmentVertical), .Group = listView.Groups(0), .Image = imageItem}, _
+                    New BetterListViewItem("Image after text") With {.AlignHorizontalImage = BetterListViewImageAlignmentHorizontal.Left, .AlignVerticalImage = BetterListViewImageAlignmentVertical.Below, .Group = listView.Groups(0), .Image = imageItem}, _
                     New BetterListViewItem("Top left") With {.AlignHorizontal = TextAlignmentHorizontal.Left, .AlignVertical = TextAlignmentVertical.Top, .Group = listView.Groups(1), .Image = imageItem}, _
                     New BetterListViewItem("Middle center") With {.AlignHorizontal = TextAlignmentHorizontal.Center, .AlignVertical = TextAlignmentVertical.Middle, .Group = listView.Groups(1), .Image = imageItem}, _
                     New BetterListViewItem("Bottom Right") With {.AlignHorizontal = TextAlignmentHorizontal.Right, .AlignVertical = TextAlignmentVertical.Bottom, .Group = listView.Groups(1), .Image = imageItem} _
