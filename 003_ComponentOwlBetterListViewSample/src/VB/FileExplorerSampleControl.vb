@@ -16,7 +16,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
             ' this sample.
             MyBase.New(720, 512, False)
             Dim content As New FileExplorerSampleContentControl()
-            Me.SetControls(content.ListView, content, DirectCast(Nothing, Control))
+            Me.SetControls(content.ListView, content, Nothing)
 		End Sub
 
 #End Region

@@ -198,7 +198,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 				For Each oldItem In Me.Items
 					For i = 0 To oldItems.Length - 1
 						If String.Equals(oldItem.Text, oldItems(i).Text, StringComparison.Ordinal) Then
-							RefreshTree(oldItems(i), CType(oldItem, FolderListViewItem))
+							RefreshTree(oldItems(i), oldItem)
 						End If
 					Next
 				Next
