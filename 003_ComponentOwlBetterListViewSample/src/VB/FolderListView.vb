@@ -192,13 +192,13 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 			
 			Me.RecreateRootItems(True)
 			
-			Dim oldItem As FolderListViewItem
+			Dim newItem As FolderListViewItem
 			Dim i As Integer
 			If oldItems IsNot Nothing Then
-				For Each oldItem In Me.Items
+				For Each newItem In Me.Items
 					For i = 0 To oldItems.Length - 1
-						If String.Equals(oldItem.Text, oldItems(i).Text, StringComparison.Ordinal) Then
-							RefreshTree(oldItems(i), oldItem)
+						If String.Equals(newItem.Text, oldItems(i).Text, StringComparison.Ordinal) Then
+							RefreshTree(oldItems(i), newItem)
 						End If
 					Next
 				Next
@@ -480,10 +480,10 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 				info = Nothing
 				Dim item As FolderListViewItem
 				For Each item In items
-					Dim _path As String = IOUtils.NormalizePath(item.FullPath, True, False)
-					Dim index As Integer = path.IndexOf(_path)
+					Dim itemPath As String = IOUtils.NormalizePath(item.FullPath, True, False)
+					Dim index As Integer = path.IndexOf(itemPath)
 					If index >= 0 Then
-						If path.Length = _path.Length Then
+						If path.Length = itemPath.Length Then
 							Me.SelectedFolderListViewItem = item
 							success = True
 						Else
@@ -494,7 +494,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 							info = item.ChildItems
 							' Keeps only the part below the matched item. For example, the item's
 							' path plus "\a\b" leaves "\a\b", which splits into "a" and "b".
-							path = path.Remove(0, _path.Length)
+							path = path.Remove(0, itemPath.Length)
 						End If
 						Exit For
 					End If

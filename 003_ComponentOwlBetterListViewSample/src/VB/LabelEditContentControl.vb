@@ -57,8 +57,8 @@ Namespace ComponentOwl.BetterListView.Samples.VB
     ''' <summary>
     '''  Converts enumeration of PlayerPosition type to string.
     ''' </summary>
-    Private Shared Function PlayerPositionToString(ByVal playerPosition__1 As PlayerPosition) As String
-      Select Case playerPosition__1
+    Private Shared Function PlayerPositionToString(ByVal position As PlayerPosition) As String
+      Select Case position
         Case PlayerPosition.Centre
           Return "Centre"
         Case PlayerPosition.Defenceman
@@ -74,7 +74,7 @@ Namespace ComponentOwl.BetterListView.Samples.VB
         Case Else
           ' A PlayerPosition with no case here throws, which breaks both CreateItem and the
           ' position dropdown.
-          Throw New System.ApplicationException(String.Format("Unknown player position: '{0}'.", playerPosition__1))
+          Throw New System.ApplicationException(String.Format("Unknown player position: '{0}'.", position))
       End Select
     End Function
     
