@@ -177,12 +177,12 @@ Namespace ComponentOwl.BetterListView.Samples.VB
 
     Private Sub PerformRequestAccept()
       RaiseEvent RequestAccept(Me, EventArgs.Empty)
-      RaiseEvent RequestAccept1(Me, EventArgs.Empty)
+      RaiseEvent IBetterListViewEmbeddedControl_RequestAccept(Me, EventArgs.Empty)
     End Sub
 
     Private Sub PerformRequestCancel()
       RaiseEvent RequestCancel(Me, EventArgs.Empty)
-      RaiseEvent RequestCancel1(Me, EventArgs.Empty)
+      RaiseEvent IBetterListViewEmbeddedControl_RequestCancel(Me, EventArgs.Empty)
     End Sub
 
     ''' <summary>
@@ -200,8 +200,8 @@ Namespace ComponentOwl.BetterListView.Samples.VB
       End Get
     End Property
 
-    Private Event RequestAccept1 As EventHandler Implements IBetterListViewEmbeddedControl.RequestAccept
-    Private Event RequestCancel1 As EventHandler Implements IBetterListViewEmbeddedControl.RequestCancel
+    Private Event IBetterListViewEmbeddedControl_RequestAccept As EventHandler Implements IBetterListViewEmbeddedControl.RequestAccept
+    Private Event IBetterListViewEmbeddedControl_RequestCancel As EventHandler Implements IBetterListViewEmbeddedControl.RequestCancel
     ''' <summary>
     ''' A Nothing subItem is ignored, so nothing is written.
     ''' </summary>
